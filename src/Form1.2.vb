@@ -8,7 +8,9 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     Public sciezka_do_folderu As String
-    Dim indeksy_plikow() As String
+    Dim indeksy_plikow(500) As String
+    Dim nazwy_folderow(100) As String
+    Dim numer_startu As Integer
 
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents xScreenShotBox As System.Windows.Forms.PictureBox

@@ -13,6 +13,21 @@ Partial Public Class Form1
     Private MouseDownY As Integer
     Public FirstPoint
     Dim lpp As Int16
+    Private stan_okna As FormWindowState
+
+    ''' <summary>
+    ''' The state last set. Mono on 64-bit X11 reads the window manager's state wrongly and reports
+    ''' Normal, so Form1_Shown and Button15 read the state from here to alternate the layouts.
+    ''' </summary>
+    Public Shadows Property WindowState As FormWindowState
+        Get
+            Return stan_okna
+        End Get
+        Set(ByVal value As FormWindowState)
+            stan_okna = value
+            MyBase.WindowState = value
+        End Set
+    End Property
 
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Label3 As System.Windows.Forms.Label
@@ -300,5 +315,27 @@ Partial Public Class Form1
             MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
+    End Sub
+
+    ''' <summary>
+    ''' Prints the order shown in RichTextBox1, one line of text a printed line, in a fixed-width font.
+    ''' FirstPoint is the index of the next line to print and lpp the lines per page, counted on the
+    ''' first page of each job.
+    ''' </summary>
+    Sub druk_raport_v2(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
+        Dim linie() As String = RichTextBox1.Lines
+        Using czcionka As New Font(FontFamily.GenericMonospace, 8)
+            Dim wysokosc As Single = czcionka.GetHeight(e.Graphics)
+            If lpp = 0 Then lpp = Math.Max(1, Int(e.MarginBounds.Height / wysokosc))
+            Dim y As Single = e.MarginBounds.Top
+            Dim i As Integer = FirstPoint
+            Do While i < linie.Length And i < FirstPoint + lpp
+                e.Graphics.DrawString(linie(i), czcionka, Brushes.Black, e.MarginBounds.Left, y)
+                y += wysokosc
+                i += 1
+            Loop
+            FirstPoint = i
+            e.HasMorePages = i < linie.Length
+        End Using
     End Sub
 End Class

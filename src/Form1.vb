@@ -68,7 +68,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Sub DetectScreenRotation(ByVal sender As Object, ByVal e As System.EventArgs)
+    Sub DetectScreenRotation(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button18.Click
 
         Dim bounds As Rectangle = Screen.GetBounds(Screen.PrimaryScreen.Bounds)
         ' A square screen counts as landscape.

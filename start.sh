@@ -1,0 +1,14 @@
+#!/bin/bash
+# Builds the catalogue and starts it from its output folder, where it keeps its data.
+# Without a display it runs on Xvfb :99, with openbox placing the window.
+set -e
+cd "$(dirname "$0")"
+bash .ci/install
+dotnet build src/WindowsApplication1.vbproj
+cd src/bin/Debug/net48
+if [ -z "$DISPLAY" ]; then
+  export DISPLAY=:99
+  pgrep -x Xvfb >/dev/null || { Xvfb :99 -screen 0 1400x900x24 & sleep 1; }
+fi
+pgrep -x openbox >/dev/null || { openbox & sleep 1; }
+MONO_IOMAP=all LANG=pl_PL.UTF-8 exec mono WindowsApplication1.exe
