@@ -11,4 +11,4 @@ if [ -z "$DISPLAY" ]; then
   pgrep -x Xvfb >/dev/null || { Xvfb :99 -screen 0 1400x900x24 & sleep 1; }
 fi
 pgrep -x openbox >/dev/null || { openbox & sleep 1; }
-MONO_IOMAP=all LANG=pl_PL.UTF-8 exec mono WindowsApplication1.exe
+LANG=pl_PL.UTF-8 exec mono WindowsApplication1.exe

@@ -41,8 +41,8 @@ Partial Public Class Form1
             ' The tree's root node must carry the last folder name of sciezka_do_folderu, because
             ' FullPath is joined to that folder's parent. cofnij_folder turns "C:\a\b" into
             ' "C:\a".
-            Label1.Text = cofnij_folder(sciezka_do_folderu) & "\" & e.Node.FullPath
-            Dim dir As New DirectoryInfo(cofnij_folder(sciezka_do_folderu) & "\" & e.Node.FullPath)
+            Label1.Text = cofnij_folder(sciezka_do_folderu) & IO.Path.DirectorySeparatorChar & e.Node.FullPath
+            Dim dir As New DirectoryInfo(cofnij_folder(sciezka_do_folderu) & IO.Path.DirectorySeparatorChar & e.Node.FullPath)
             Dim filedatas As FileInfo() = dir.GetFiles()
             ListBox2.Items.Clear()
             ListBox3.Items.Clear()
@@ -122,7 +122,7 @@ Partial Public Class Form1
                 Label16.Text = ""
                 Label19.Text = ""
             Else
-                xScreenShotBox.Image = New Bitmap(Label1.Text + "\" + ListBox3.Items(ListBox2.SelectedIndex).ToString)
+                xScreenShotBox.Image = New Bitmap(Label1.Text + IO.Path.DirectorySeparatorChar + ListBox3.Items(ListBox2.SelectedIndex).ToString)
                 xScreenShotName.Text = ListBox3.Items(ListBox2.SelectedIndex)
             End If
         Catch ex As Exception
@@ -142,7 +142,7 @@ Partial Public Class Form1
         If ListBox2.SelectedItem = Nothing Then ListBox2.SelectedItem = 1
 
         If ListBox2.SelectedItem = Nothing Then Exit Sub
-        Dim picpath As String = (Label1.Text + "\") & ListBox3.Items(ListBox2.SelectedIndex)
+        Dim picpath As String = (Label1.Text + IO.Path.DirectorySeparatorChar) & ListBox3.Items(ListBox2.SelectedIndex)
         ' Only a node whose own text contains ZAMÓWIENIA shows files as text, while the list
         ' filter tests the full path.
         If TreeView1.SelectedNode.Text.Contains("ZAMÓWIENIA") Then
@@ -234,7 +234,7 @@ Partial Public Class Form1
         ' and price labels as they were.
         If Len(zwrot) = 0 Then Return ""
 
-        Dim sciezka As String = Application.StartupPath + "\magazyn.txt"
+        Dim sciezka As String = Application.StartupPath + IO.Path.DirectorySeparatorChar + "magazyn.txt"
         If Not File.Exists(sciezka) Then
             Return ""
         End If
@@ -306,7 +306,7 @@ Partial Public Class Form1
             If (ListBox2.SelectedIndex > 0) Then ListBox2.SelectedIndex -= 1
         End If
 
-        Dim picpath As String = (Label1.Text & "\") & ListBox3.Items(ListBox2.SelectedIndex)
+        Dim picpath As String = (Label1.Text & IO.Path.DirectorySeparatorChar) & ListBox3.Items(ListBox2.SelectedIndex)
 
 
         Dim InputImage As Bitmap = Image.FromFile(picpath)
@@ -407,7 +407,7 @@ Partial Public Class Form1
     Function cofnij_folder(ByVal path As String)
         Dim poz As Integer
         For poz = Len(path) To 1 Step -1
-            If Mid(path, poz, 1) = "\" Then
+            If Mid(path, poz, 1) = IO.Path.DirectorySeparatorChar Then
                 path = Mid(path, 1, poz - 1)
                 Exit For
             End If
@@ -494,13 +494,13 @@ Partial Public Class Form1
 
         TextBox2.Text = ""
         TextBox3.Text = ""
-        If File.Exists(Application.StartupPath + "\koszyk.txt") Then File.Delete(Application.StartupPath + "\koszyk.txt")
+        If File.Exists(Application.StartupPath + IO.Path.DirectorySeparatorChar + "koszyk.txt") Then File.Delete(Application.StartupPath + IO.Path.DirectorySeparatorChar + "koszyk.txt")
     End Sub
 
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
-        If System.IO.Directory.Exists(Application.StartupPath + "\ZAMÓWIENIA") Then
+        If System.IO.Directory.Exists(Application.StartupPath + IO.Path.DirectorySeparatorChar + "ZAMÓWIENIA") Then
         Else
-            System.IO.Directory.CreateDirectory(Application.StartupPath + "\ZAMÓWIENIA")
+            System.IO.Directory.CreateDirectory(Application.StartupPath + IO.Path.DirectorySeparatorChar + "ZAMÓWIENIA")
         End If
         Dim nazwa_pliku As String
 
@@ -514,7 +514,7 @@ Partial Public Class Form1
             ' The name pattern is yyyyMMdd_HHmmss_ followed by up to 16 characters of the customer
             ' text. Two saves in the same second with the same customer overwrite each other
             ' because of FileMode.Create.
-            nazwa_pliku = Convert.ToString(Application.StartupPath & "\ZAMÓWIENIA\" + Format(Now(), "yyyyMMdd") + "_" + Format(Now(), "HHmmss") + "_" + nazwa_krotka + ".txt")
+            nazwa_pliku = Convert.ToString(Application.StartupPath & IO.Path.DirectorySeparatorChar & "ZAMÓWIENIA" & IO.Path.DirectorySeparatorChar + Format(Now(), "yyyyMMdd") + "_" + Format(Now(), "HHmmss") + "_" + nazwa_krotka + ".txt")
             fs1 = New System.IO.FileStream(nazwa_pliku, FileMode.Create, FileAccess.Write)
 
             sw = New System.IO.StreamWriter(fs1, System.Text.Encoding.Default)

@@ -36,7 +36,7 @@ Partial Public Class Form1
   End Function
 
   Private Sub Button11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.Click
-    If File.Exists(Application.StartupPath & "\config.ini") Then
+    If File.Exists(Application.StartupPath & IO.Path.DirectorySeparatorChar & "config.ini") Then
 
     Else
 
@@ -87,7 +87,7 @@ Partial Public Class Form1
 
       ' ListBox3 holds the file names parallel to ListBox2, both indexed by
       ' ListBox2.SelectedIndex, so an item must be selected here.
-      filename = Label1.Text & "\" & ListBox3.Items.Item(ListBox2.SelectedIndex)
+      filename = Label1.Text & IO.Path.DirectorySeparatorChar & ListBox3.Items.Item(ListBox2.SelectedIndex)
 
       ' The button stays disabled until RunWorkerCompleted, so RunWorkerAsync is never called
       ' while the worker is busy, which would throw.
@@ -152,7 +152,7 @@ Partial Public Class Form1
 
       If MessageBox.Show("Czy chcesz skasować " + ListBox3.Items(ListBox2.SelectedIndex) + " ?", "Potwierdź usunięcie", MessageBoxButtons.OKCancel, MessageBoxIcon.None, MessageBoxDefaultButton.Button1) = DialogResult.OK Then
 
-        File.Delete(Label1.Text + "\" + ListBox3.Items(ListBox2.SelectedIndex))
+        File.Delete(Label1.Text + IO.Path.DirectorySeparatorChar + ListBox3.Items(ListBox2.SelectedIndex))
 
         index = ListBox2.SelectedIndex
 
@@ -197,7 +197,7 @@ Partial Public Class Form1
 
     DataGridView1.Rows.Clear()
     DataGridView1.RowCount = 0
-    Dim file_to_open As String = (Label1.Text & "\" & ListBox3.Items(ListBox2.SelectedIndex))
+    Dim file_to_open As String = (Label1.Text & IO.Path.DirectorySeparatorChar & ListBox3.Items(ListBox2.SelectedIndex))
 
     Dim FileReader As StreamReader
     Dim overflow As Boolean = False
@@ -334,6 +334,20 @@ Partial Public Class Form1
     End If
   End Sub
 
+  Private Sub Button17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button17.Click
+    TreeView1.Visible = False
+    TreeView1.Nodes.Clear()
+    TreeView1.Visible = True
+
+    ' No range chosen reloads the folder tree; otherwise the tree is rebuilt from the startup folder
+    ' with the folders holding products in that price range.
+    If ComboBox1.SelectedIndex < 1 Then
+      LoadFolderTree(sciezka_do_folderu)
+    Else
+      LoadDir_szukanie_cena(Application.StartupPath, TreeView1.Nodes.Add(My.Computer.FileSystem.GetName(Application.StartupPath)))
+    End If
+  End Sub
+
   Private Sub DataGridView1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGridView1.KeyDown
     ' Closing runs FormClosing, which saves the basket.
     If (e.KeyData = Keys.Escape) Then
@@ -402,7 +416,7 @@ Partial Public Class Form1
   ''' </summary>
   Public Function sprawdz_koszyk()
 
-    If File.Exists(Application.StartupPath & "\koszyk.txt") Then
+    If File.Exists(Application.StartupPath & IO.Path.DirectorySeparatorChar & "koszyk.txt") Then
     Else
       Exit Function
     End If
@@ -411,7 +425,7 @@ Partial Public Class Form1
 
       DataGridView1.Rows.Clear()
       DataGridView1.RowCount = 0
-      Dim file_to_open As String = Application.StartupPath & "\koszyk.txt"
+      Dim file_to_open As String = Application.StartupPath & IO.Path.DirectorySeparatorChar & "koszyk.txt"
 
       Dim FileReader As StreamReader
       Dim overflow As Boolean = False
@@ -528,8 +542,8 @@ Partial Public Class Form1
 
       ' The old basket is deleted first, so an empty grid leaves no koszyk.txt and the next start
       ' restores nothing.
-      If File.Exists(Application.StartupPath & "\koszyk.txt") Then
-        File.Delete(Application.StartupPath & "\koszyk.txt")
+      If File.Exists(Application.StartupPath & IO.Path.DirectorySeparatorChar & "koszyk.txt") Then
+        File.Delete(Application.StartupPath & IO.Path.DirectorySeparatorChar & "koszyk.txt")
       End If
 
       If DataGridView1.RowCount = 0 Then Exit Function
@@ -540,7 +554,7 @@ Partial Public Class Form1
 
 
         Dim file_zapis As String
-        file_zapis = Convert.ToString(Application.StartupPath & "\koszyk.txt")
+        file_zapis = Convert.ToString(Application.StartupPath & IO.Path.DirectorySeparatorChar & "koszyk.txt")
         Dim fstr As New FileStream(file_zapis, FileMode.Create, FileAccess.Write)
 
 

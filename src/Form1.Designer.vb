@@ -160,6 +160,7 @@ Partial Class Form1
         '
         'TreeView1
         '
+        Me.TreeView1.PathSeparator = IO.Path.DirectorySeparatorChar
         Me.TreeView1.Location = New System.Drawing.Point(5, 33)
         Me.TreeView1.Size = New System.Drawing.Size(250, 375)
         Me.TreeView1.Name = "TreeView1"
@@ -294,13 +295,14 @@ Partial Class Form1
         '
         Me.Label2.AutoSize = True
         Me.Label2.Location = New System.Drawing.Point(920, 95)
-        Me.Label2.Text = "Dostępność:"
+        Me.Label2.Text = "Z magazynu:"
         Me.Label2.Name = "Label2"
         '
         'Label10
         '
         Me.Label10.AutoSize = True
-        Me.Label10.Location = New System.Drawing.Point(1010, 95)
+        Me.Label10.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold)
+        Me.Label10.Location = New System.Drawing.Point(300, 10)
         Me.Label10.Text = ""
         Me.Label10.Name = "Label10"
         '
@@ -378,6 +380,7 @@ Partial Class Form1
         Me.Panel1.Controls.Add(Me.Button1)
         Me.Panel1.Controls.Add(Me.Button2)
         Me.Panel1.Controls.Add(Me.Label6)
+        Me.Panel1.Controls.Add(Me.Label10)
         '
         'TextBox1
         '
@@ -597,7 +600,6 @@ Partial Class Form1
         Me.Controls.Add(Me.Label3)
         Me.Controls.Add(Me.xScreenShotName)
         Me.Controls.Add(Me.Label2)
-        Me.Controls.Add(Me.Label10)
         Me.Controls.Add(Me.Label15)
         Me.Controls.Add(Me.Label16)
         Me.Controls.Add(Me.Label11)

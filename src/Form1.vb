@@ -142,7 +142,7 @@ Partial Public Class Form1
                     'platforma pomiarowa
                     Dim index As Integer
 
-                    index = d.LastIndexOf("\")
+                    index = d.LastIndexOf(IO.Path.DirectorySeparatorChar)
 
                     Node.Nodes.Add(d.Substring(index + 1, d.Length - index - 1).ToString.Trim).Tag = d
 
@@ -162,8 +162,8 @@ Partial Public Class Form1
         Dim katalog As String
 
         If RadioButton1.Checked Then
-            index = DirPath.LastIndexOf("\")
-            katalog = DirPath.Substring(index + 1, DirPath.Length - index - 1) & "\"
+            index = DirPath.LastIndexOf(IO.Path.DirectorySeparatorChar)
+            katalog = DirPath.Substring(index + 1, DirPath.Length - index - 1) & IO.Path.DirectorySeparatorChar
 
             '***************************************************************** nazwy_folderow
             Dim nazwa As String = ""
@@ -184,7 +184,7 @@ Partial Public Class Form1
                 ' Worked example: DirPath "C:\Shop" and f "C:\Shop\A\B\x.jpg" give katalog
                 ' "Shop\", s "A\B\x.jpg", index 3 and nazwa "Shop\A\B".
                 Dim s = Mid(f, Len(DirPath) + 2, Len(f) - Len(DirPath))
-                index = s.LastIndexOf("\")
+                index = s.LastIndexOf(IO.Path.DirectorySeparatorChar)
                 nazwa = katalog & Mid(s, 1, index)
 
                 ' nazwy_folderow has 101 slots filled from index 0 upward with no gaps. A
@@ -207,20 +207,20 @@ Partial Public Class Form1
 
             For i = 0 To 100
                 If Len(nazwy_folderow(i)) > 0 Then
-                    index = nazwy_folderow(i).IndexOf("\")
+                    index = nazwy_folderow(i).IndexOf(IO.Path.DirectorySeparatorChar)
                     ' Strips the leading "Shop\" part, so "Shop\A\B" becomes "A\B". "A" is then
                     ' added under Node in the loop and "B" under the node keyed "A".
                     Dim nazwa_podkatalog As String = Mid(nazwy_folderow(i), index + 2, Len(nazwy_folderow(i)) - index)
                     Dim k As Short = 1
-                    If nazwa_podkatalog.Contains("\") Then
+                    If nazwa_podkatalog.Contains(IO.Path.DirectorySeparatorChar) Then
 
                         Dim nazwa_podkatalog_1 As String = ""
 
                         Dim gora_drzewa As String = ""
 
 
-                        Do While nazwa_podkatalog.Contains("\")
-                            index = nazwa_podkatalog.IndexOf("\")
+                        Do While nazwa_podkatalog.Contains(IO.Path.DirectorySeparatorChar)
+                            index = nazwa_podkatalog.IndexOf(IO.Path.DirectorySeparatorChar)
 
                             nazwa_podkatalog_1 = Mid(nazwa_podkatalog, 1, index)
                             nazwa_podkatalog = Mid(nazwa_podkatalog, index + 2, Len(nazwa_podkatalog) - index)
@@ -279,8 +279,8 @@ Partial Public Class Form1
         End If
 
         If RadioButton2.Checked Then
-            index = DirPath.LastIndexOf("\")
-            katalog = DirPath.Substring(index + 1, DirPath.Length - index - 1) & "\"
+            index = DirPath.LastIndexOf(IO.Path.DirectorySeparatorChar)
+            katalog = DirPath.Substring(index + 1, DirPath.Length - index - 1) & IO.Path.DirectorySeparatorChar
 
             '***************************************************************** nazwy_folderow
             Dim nazwa As String = ""
@@ -300,7 +300,7 @@ Partial Public Class Form1
 
 
 
-            cale_indeksy = Application.StartupPath & "\magazyn.txt"
+            cale_indeksy = Application.StartupPath & IO.Path.DirectorySeparatorChar & "magazyn.txt"
             ' Without magazyn.txt in the program folder a dialog is shown and the tree is left as
             ' it is.
             If IO.File.Exists(cale_indeksy) = False Then
@@ -362,7 +362,7 @@ dalej:
                     index = f.IndexOf(format_utf(DirPath))
 
                     Dim s = Mid(f, Len(DirPath) + 2, Len(f) - Len(DirPath))
-                    index = s.LastIndexOf("\")
+                    index = s.LastIndexOf(IO.Path.DirectorySeparatorChar)
                     nazwa = katalog & Mid(s, 1, index)
 
                     For j = 0 To 100
@@ -384,18 +384,18 @@ dalej:
 
             For i = 0 To 100
                 If Len(nazwy_folderow(i)) > 0 Then
-                    index = nazwy_folderow(i).IndexOf("\")
+                    index = nazwy_folderow(i).IndexOf(IO.Path.DirectorySeparatorChar)
                     Dim nazwa_podkatalog As String = Mid(nazwy_folderow(i), index + 2, Len(nazwy_folderow(i)) - index)
                     Dim k As Short = 1
-                    If nazwa_podkatalog.Contains("\") Then
+                    If nazwa_podkatalog.Contains(IO.Path.DirectorySeparatorChar) Then
 
                         Dim nazwa_podkatalog_1 As String = ""
 
                         Dim gora_drzewa As String = ""
 
 
-                        Do While nazwa_podkatalog.Contains("\")
-                            index = nazwa_podkatalog.IndexOf("\")
+                        Do While nazwa_podkatalog.Contains(IO.Path.DirectorySeparatorChar)
+                            index = nazwa_podkatalog.IndexOf(IO.Path.DirectorySeparatorChar)
 
                             nazwa_podkatalog_1 = Mid(nazwa_podkatalog, 1, index)
                             nazwa_podkatalog = Mid(nazwa_podkatalog, index + 2, Len(nazwa_podkatalog) - index)
@@ -458,8 +458,8 @@ dalej:
         Dim index As Integer
         Dim katalog As String
 
-        index = DirPath.LastIndexOf("\")
-        katalog = DirPath.Substring(index + 1, DirPath.Length - index - 1) & "\"
+        index = DirPath.LastIndexOf(IO.Path.DirectorySeparatorChar)
+        katalog = DirPath.Substring(index + 1, DirPath.Length - index - 1) & IO.Path.DirectorySeparatorChar
 
         '***************************************************************** nazwy_folderow
         Dim nazwa As String = ""
@@ -479,7 +479,7 @@ dalej:
 
 
 
-        cale_indeksy = Application.StartupPath & "\magazyn.txt"
+        cale_indeksy = Application.StartupPath & IO.Path.DirectorySeparatorChar & "magazyn.txt"
         If IO.File.Exists(cale_indeksy) = False Then
             _okno_.Label1.Text = "Brak pliku magazyn.txt"
             _okno_.ShowDialog()
@@ -576,7 +576,7 @@ dalej:
                 index = f.IndexOf(format_utf(DirPath))
 
                 Dim s = Mid(f, Len(DirPath) + 2, Len(f) - Len(DirPath))
-                index = s.LastIndexOf("\")
+                index = s.LastIndexOf(IO.Path.DirectorySeparatorChar)
                 nazwa = katalog & Mid(s, 1, index)
 
                 For j = 0 To 100
@@ -598,18 +598,18 @@ dalej:
 
         For i = 0 To 100
             If Len(nazwy_folderow(i)) > 0 Then
-                index = nazwy_folderow(i).IndexOf("\")
+                index = nazwy_folderow(i).IndexOf(IO.Path.DirectorySeparatorChar)
                 Dim nazwa_podkatalog As String = Mid(nazwy_folderow(i), index + 2, Len(nazwy_folderow(i)) - index)
                 Dim k As Short = 1
-                If nazwa_podkatalog.Contains("\") Then
+                If nazwa_podkatalog.Contains(IO.Path.DirectorySeparatorChar) Then
 
                     Dim nazwa_podkatalog_1 As String = ""
 
                     Dim gora_drzewa As String = ""
 
 
-                    Do While nazwa_podkatalog.Contains("\")
-                        index = nazwa_podkatalog.IndexOf("\")
+                    Do While nazwa_podkatalog.Contains(IO.Path.DirectorySeparatorChar)
+                        index = nazwa_podkatalog.IndexOf(IO.Path.DirectorySeparatorChar)
 
                         nazwa_podkatalog_1 = Mid(nazwa_podkatalog, 1, index)
                         nazwa_podkatalog = Mid(nazwa_podkatalog, index + 2, Len(nazwa_podkatalog) - index)
@@ -719,7 +719,7 @@ dalej:
                 ' Only subfolders whose full path is listed in nazwy_folderow are added.
                 If dont_add = True Then
 
-                    Dim index = d.LastIndexOf("\")
+                    Dim index = d.LastIndexOf(IO.Path.DirectorySeparatorChar)
                     Node.Nodes.Add(d.Substring(index + 1, d.Length - index - 1))
                     Node.LastNode.Tag = d
 

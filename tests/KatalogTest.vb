@@ -1,0 +1,119 @@
+Public Class KatalogTest
+    Inherits Pomoc
+
+    Public Sub New()
+        Obraz(IO.Path.Combine("Katalog", "Buty"), "Trampki_1001_45,50.png")
+        Obraz(IO.Path.Combine("Katalog", "Buty"), "Kozaki_1002_120,00.png", 30)
+        IO.File.WriteAllText(Sciezka("Katalog", "Buty", "opis.txt"), "")
+        Obraz(IO.Path.Combine("Katalog", "Buty", "Zimowe"), "Kapcie_1003_9,99.png")
+    End Sub
+
+    Private Sub Magazyn_butow()
+        Magazyn(Pozycja("1001", "5", "10", "Trampki", "45.50", "37.00"),
+                Pozycja("1002", "0", "3", "Kozaki", "120.00", "97.56"),
+                Pozycja("1003", "2", "1", "Kapcie", "9.99", "8.12"))
+    End Sub
+
+    ''' <summary>Selects the node reached by these texts from the root, expanding on the way.</summary>
+    Private Function Wybierz(ParamArray teksty() As String) As TreeNode
+        Dim wezel As TreeNode = Okno.TreeView1.Nodes(0)
+        For Each tekst In teksty
+            wezel.Expand()
+            wezel = wezel.Nodes.Cast(Of TreeNode).First(Function(w) w.Text = tekst)
+        Next
+        Okno.TreeView1.SelectedNode = wezel
+        Czekaj(100)
+        Return wezel
+    End Function
+
+    Private Function Lista() As String()
+        Return Okno.ListBox2.Items.Cast(Of String).OrderBy(Function(n) n).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub Przegladanie_pokazuje_foldery_obrazy_i_dane_z_magazynu()
+        Magazyn_butow()
+        Otworz()
+
+        Dim buty As TreeNode = Wybierz("Katalog", "Buty")
+        Assert.Equal({"Zimowe"}, Wezly(buty))
+        Assert.Equal({"Kozaki_1002", "Trampki_1001"}, Lista())
+        Assert.Equal(0, Okno.ListBox2.SelectedIndex)
+        Assert.NotNull(Okno.xScreenShotBox.Image)
+
+        Okno.ListBox2.SelectedIndex = Okno.ListBox3.Items.IndexOf("Trampki_1001_45,50.png")
+        Assert.Equal("Trampki_1001", Okno.xScreenShotName.Text)
+        Assert.Equal({"45,50", "37,00", "10", "5", "dostępny"}, {Okno.Label4.Text, Okno.Label19.Text, Okno.Label16.Text, Okno.Label12.Text, Okno.Label10.Text})
+        Assert.Equal(Color.Black, Okno.Label10.ForeColor)
+
+        Okno.ListBox2.SelectedIndex = Okno.ListBox3.Items.IndexOf("Kozaki_1002_120,00.png")
+        Assert.Equal({"Kozaki_1002", "0", "nie dostępny"}, {Okno.xScreenShotName.Text, Okno.Label12.Text, Okno.Label10.Text})
+        Assert.Equal(Color.Red, Okno.Label10.ForeColor)
+    End Sub
+
+    <Fact>
+    Public Sub Poprzedni_i_nastepny_przechodza_po_liscie_i_zatrzymuja_sie_na_koncach()
+        Magazyn_butow()
+        Otworz()
+        Wybierz("Katalog", "Buty")
+        Dim pierwszy As String = Okno.xScreenShotName.Text
+
+        Okno.Button2.PerformClick()
+        Assert.Equal(1, Okno.ListBox2.SelectedIndex)
+        Assert.NotEqual(pierwszy, Okno.xScreenShotName.Text)
+        Okno.Button2.PerformClick()
+        Assert.Equal(1, Okno.ListBox2.SelectedIndex)
+
+        Okno.Button1.PerformClick()
+        Assert.Equal(0, Okno.ListBox2.SelectedIndex)
+        Assert.Equal(pierwszy, Okno.xScreenShotName.Text)
+        Okno.Button1.PerformClick()
+        Assert.Equal(0, Okno.ListBox2.SelectedIndex)
+    End Sub
+
+    <Fact>
+    Public Sub Szukanie_po_nazwie_pliku_zostawia_pasujace_foldery_i_pliki()
+        Otworz()
+        Okno.TextBox4.Text = "Tramp"
+        Okno.Button9.PerformClick()
+
+        Assert.Equal({"Katalog"}, Wezly(Okno.TreeView1.Nodes(0)))
+        Wybierz("Katalog", "Buty")
+        Assert.Equal({"Trampki_1001"}, Lista())
+
+        Okno.TextBox4.Text = ""
+        Okno.Button9.PerformClick()
+        Assert.Contains(Sciezka("Katalog"), Okno.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(w) CStr(w.Tag)))
+    End Sub
+
+    <Fact>
+    Public Sub Szukanie_w_magazynie_prowadzi_od_nazwy_przez_indeks_do_plikow()
+        Otworz()
+        Okno.RadioButton2.Checked = True
+        Okno.TextBox4.Text = "kapcie"
+        Okno.Button9.PerformClick()
+        Assert.Equal({"Brak pliku magazyn.txt"}, Komunikaty)
+        Assert.Empty(Okno.TreeView1.Nodes(0).Nodes)
+
+        Magazyn_butow()
+        Okno.Button9.PerformClick()
+        Assert.Equal({"Katalog"}, Wezly(Okno.TreeView1.Nodes(0)))
+        Wybierz("Katalog", "Buty", "Zimowe")
+        Assert.Equal({"Kapcie_1003"}, Lista())
+    End Sub
+
+    <Fact>
+    Public Sub Szukanie_po_cenie_zostawia_produkty_z_przedzialu()
+        Magazyn_butow()
+        Otworz()
+        Okno.ComboBox1.SelectedIndex = 5
+        Okno.Button17.PerformClick()
+        Wybierz("Katalog", "Buty")
+        Assert.Equal({"Trampki_1001"}, Lista())
+
+        Okno.ComboBox1.SelectedIndex = 0
+        Okno.Button17.PerformClick()
+        Wybierz("Katalog", "Buty")
+        Assert.Equal({"Kozaki_1002", "Trampki_1001"}, Lista())
+    End Sub
+End Class
