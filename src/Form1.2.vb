@@ -551,8 +551,13 @@ Partial Public Class Form1
             fs1.Close()
             ' The cart is cleared and koszyk.txt deleted only after every row has been written.
             Button6.PerformClick()
-            ' This opens the saved order with the program associated with .txt.
-            Process.Start(nazwa_pliku)
+            ' This opens the saved order with the program associated with .txt. Mono cannot open a
+            ' data file by itself, so there xdg-open does it.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                Process.Start("xdg-open", """" & nazwa_pliku & """")
+            Else
+                Process.Start(nazwa_pliku)
+            End If
 
         End If
     End Sub

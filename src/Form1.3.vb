@@ -403,7 +403,13 @@ Partial Public Class Form1
 
       Return True
     Else
-
+      ' Mono's grid handles Enter itself after raising KeyDown, which would close the Sztuk cell
+      ' at once, so Enter on the grid goes to DataGridView1_KeyDown here and is consumed.
+      If (keyData = Keys.Enter) And DataGridView1.Focused Then
+        Dim klawisz As New KeyEventArgs(keyData)
+        DataGridView1_KeyDown(DataGridView1, klawisz)
+        Return klawisz.Handled
+      End If
     End If
 
   End Function

@@ -315,9 +315,8 @@ Partial Class Form1
         '
         'Label16
         '
-        Me.Label16.AutoSize = True
         Me.Label16.Location = New System.Drawing.Point(1010, 120)
-        Me.Label16.Text = ""
+        Me.Label16.Size = New System.Drawing.Size(100, 16)
         Me.Label16.Name = "Label16"
         '
         'Label11
@@ -329,9 +328,8 @@ Partial Class Form1
         '
         'Label12
         '
-        Me.Label12.AutoSize = True
         Me.Label12.Location = New System.Drawing.Point(1010, 145)
-        Me.Label12.Text = ""
+        Me.Label12.Size = New System.Drawing.Size(100, 16)
         Me.Label12.Name = "Label12"
         '
         'Label7
@@ -343,9 +341,8 @@ Partial Class Form1
         '
         'Label4
         '
-        Me.Label4.AutoSize = True
         Me.Label4.Location = New System.Drawing.Point(1010, 170)
-        Me.Label4.Text = ""
+        Me.Label4.Size = New System.Drawing.Size(100, 16)
         Me.Label4.Name = "Label4"
         '
         'Label18
@@ -357,9 +354,8 @@ Partial Class Form1
         '
         'Label19
         '
-        Me.Label19.AutoSize = True
         Me.Label19.Location = New System.Drawing.Point(1010, 195)
-        Me.Label19.Text = ""
+        Me.Label19.Size = New System.Drawing.Size(100, 16)
         Me.Label19.Name = "Label19"
         '
         'Button7
@@ -442,6 +438,7 @@ Partial Class Form1
         '
         Me.DataGridView1.AllowUserToAddRows = False
         Me.DataGridView1.Anchor = CType(15, System.Windows.Forms.AnchorStyles)
+        Me.DataGridView1.EditMode = System.Windows.Forms.DataGridViewEditMode.EditProgrammatically
         Me.DataGridView1.Location = New System.Drawing.Point(5, 5)
         Me.DataGridView1.RowHeadersVisible = False
         Me.DataGridView1.Size = New System.Drawing.Size(608, 380)
@@ -554,7 +551,6 @@ Partial Class Form1
         '
         Me.Column5.HeaderText = "Sztuk"
         Me.Column5.Name = "Column5"
-        Me.Column5.ReadOnly = True
         Me.Column5.Width = 55
         '
         'Column6

@@ -2,29 +2,8 @@ Public Class KatalogTest
     Inherits Pomoc
 
     Public Sub New()
-        Obraz(IO.Path.Combine("Katalog", "Buty"), "Trampki_1001_45,50.png")
-        Obraz(IO.Path.Combine("Katalog", "Buty"), "Kozaki_1002_120,00.png", 30)
-        IO.File.WriteAllText(Sciezka("Katalog", "Buty", "opis.txt"), "")
-        Obraz(IO.Path.Combine("Katalog", "Buty", "Zimowe"), "Kapcie_1003_9,99.png")
+        Obrazy()
     End Sub
-
-    Private Sub Magazyn_butow()
-        Magazyn(Pozycja("1001", "5", "10", "Trampki", "45.50", "37.00"),
-                Pozycja("1002", "0", "3", "Kozaki", "120.00", "97.56"),
-                Pozycja("1003", "2", "1", "Kapcie", "9.99", "8.12"))
-    End Sub
-
-    ''' <summary>Selects the node reached by these texts from the root, expanding on the way.</summary>
-    Private Function Wybierz(ParamArray teksty() As String) As TreeNode
-        Dim wezel As TreeNode = Okno.TreeView1.Nodes(0)
-        For Each tekst In teksty
-            wezel.Expand()
-            wezel = wezel.Nodes.Cast(Of TreeNode).First(Function(w) w.Text = tekst)
-        Next
-        Okno.TreeView1.SelectedNode = wezel
-        Czekaj(100)
-        Return wezel
-    End Function
 
     Private Function Lista() As String()
         Return Okno.ListBox2.Items.Cast(Of String).OrderBy(Function(n) n).ToArray()

@@ -10,7 +10,7 @@ Public MustInherit Class Pomoc
     Implements IDisposable
 
     Protected ReadOnly Folder As String = Application.StartupPath
-    ''' <summary>Label1 of each _okno_ answered, or the caption of any other dialog.</summary>
+    ''' <summary>Label1 of each _okno_ answered, or the text of a message box.</summary>
     Protected ReadOnly Komunikaty As New List(Of String)
     Protected Odpowiedz As DialogResult = DialogResult.OK
     Protected Okno As Form1
@@ -26,7 +26,8 @@ Public MustInherit Class Pomoc
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
             If f.Modal Then
                 Dim komunikat As _okno_ = TryCast(f, _okno_)
-                Komunikaty.Add(If(komunikat Is Nothing, f.Text, komunikat.Label1.Text))
+                Dim tekst = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Komunikaty.Add(If(komunikat IsNot Nothing, komunikat.Label1.Text, If(tekst Is Nothing, f.Text, CStr(tekst.GetValue(f)))))
                 f.DialogResult = Odpowiedz
             End If
         Next
@@ -54,6 +55,32 @@ Public MustInherit Class Pomoc
         IO.File.WriteAllLines(Sciezka("magazyn.txt"), wiersze, Text.Encoding.Default)
     End Sub
 
+    ''' <summary>Pictures in Katalog/Buty and Katalog/Buty/Zimowe, and a file that is no picture.</summary>
+    Protected Sub Obrazy()
+        Obraz(IO.Path.Combine("Katalog", "Buty"), "Trampki_1001_45,50.png")
+        Obraz(IO.Path.Combine("Katalog", "Buty"), "Kozaki_1002_120,00.png", 30)
+        IO.File.WriteAllText(Sciezka("Katalog", "Buty", "opis.txt"), "")
+        Obraz(IO.Path.Combine("Katalog", "Buty", "Zimowe"), "Kapcie_1003_9,99.png")
+    End Sub
+
+    Protected Sub Magazyn_butow()
+        Magazyn(Pozycja("1001", "5", "10", "Trampki", "45.50", "37.00"),
+                Pozycja("1002", "0", "3", "Kozaki", "120.00", "97.56"),
+                Pozycja("1003", "2", "1", "Kapcie", "9.99", "8.12"))
+    End Sub
+
+    ''' <summary>Selects the node reached by these texts from the root, expanding on the way.</summary>
+    Protected Function Wybierz(ParamArray teksty() As String) As TreeNode
+        Dim wezel As TreeNode = Okno.TreeView1.Nodes(0)
+        For Each tekst In teksty
+            wezel.Expand()
+            wezel = wezel.Nodes.Cast(Of TreeNode).First(Function(w) w.Text = tekst)
+        Next
+        Okno.TreeView1.SelectedNode = wezel
+        Czekaj(100)
+        Return wezel
+    End Function
+
     Protected Function Otworz() As Form1
         Okno = New Form1()
         Okno.Show()
@@ -68,6 +95,17 @@ Public MustInherit Class Pomoc
             Application.DoEvents()
             Threading.Thread.Sleep(10)
         Loop While Now < koniec
+    End Sub
+
+    ''' <summary>Raises an event of a control as a user's action would, through its protected On method.</summary>
+    Protected Shared Sub Zdarzenie(obiekt As Object, metoda As String, argumenty As EventArgs)
+        obiekt.GetType().GetMethod(metoda, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(obiekt, {argumenty})
+    End Sub
+
+    ''' <summary>A key pressed in a control, handed on as the message loop does.</summary>
+    Protected Shared Sub Klawisz(kontrolka As Control, klawisz As Keys)
+        Dim komunikat As Message = Message.Create(kontrolka.Handle, &H100, New IntPtr(klawisz), IntPtr.Zero)
+        If Not kontrolka.PreProcessMessage(komunikat) Then Zdarzenie(kontrolka, "OnKeyDown", New KeyEventArgs(klawisz))
     End Sub
 
     Protected Function Wezly(wezel As TreeNode) As String()
