@@ -65,6 +65,7 @@ Partial Public Class Form1
 
     End If
 
+    config = New Ini(Application.StartupPath & IO.Path.DirectorySeparatorChar & "config.ini")
     Me.email_from = config.Read("Config", "email_from", "")
     Me.pass = config.Read("Config", "pass", "")
     Me.port = config.Read("Config", "port", "")

@@ -324,6 +324,8 @@ Partial Public Class Form1
     ''' </summary>
     Sub druk_raport_v2(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         Dim linie() As String = RichTextBox1.Lines
+        ' Mono's printing places and sizes text in points where the bounds are in hundredths of an inch.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then e.Graphics.Transform = New Drawing2D.Matrix(0.72F, 0, 0, 0.72F, 0, 0)
         Using czcionka As New Font(FontFamily.GenericMonospace, 8)
             Dim wysokosc As Single = czcionka.GetHeight(e.Graphics)
             If lpp = 0 Then lpp = Math.Max(1, Int(e.MarginBounds.Height / wysokosc))

@@ -28,7 +28,8 @@ Public MustInherit Class Pomoc
                 Dim komunikat As _okno_ = TryCast(f, _okno_)
                 Dim tekst = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                 Komunikaty.Add(If(komunikat IsNot Nothing, komunikat.Label1.Text, If(tekst Is Nothing, f.Text, CStr(tekst.GetValue(f)))))
-                f.DialogResult = Odpowiedz
+                Dim okno As Form = f
+                okno.BeginInvoke(New MethodInvoker(Sub() okno.DialogResult = Odpowiedz))
             End If
         Next
     End Sub
