@@ -61,7 +61,7 @@ Public Class KatalogTest
         Assert.Equal({"Trampki_1001"}, Lista())
 
         Okno.TextBox4.Text = ""
-        Okno.Button9.PerformClick()
+        Klawisz(Okno.TextBox4, Keys.Enter)
         Assert.Contains(Sciezka("Katalog"), Okno.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(w) CStr(w.Tag)))
     End Sub
 

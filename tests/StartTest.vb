@@ -27,7 +27,7 @@ Public Class StartTest
     End Sub
 
     <Fact>
-    Public Sub Przyciski_okna_przelaczaja_uklad_minimalizuja_i_zamykaja_z_zapisem()
+    Public Sub Przyciski_okna_przelaczaja_uklad_pokazuja_orientacje_minimalizuja_i_zamykaja_z_zapisem()
         Koszyk()
         Otworz()
         Assert.Equal(FormWindowState.Maximized, Okno.WindowState)
@@ -38,6 +38,9 @@ Public Class StartTest
         Okno.Button15.PerformClick()
         Assert.Equal(FormWindowState.Maximized, Okno.WindowState)
         Assert.Equal(Screen.PrimaryScreen.Bounds.Width, Okno.Width)
+
+        Okno.Button18.PerformClick()
+        Assert.Equal({"Run in landscape"}, Komunikaty)
 
         Okno.Button14.PerformClick()
         Assert.Equal(FormWindowState.Minimized, Okno.WindowState)
