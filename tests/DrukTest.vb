@@ -13,12 +13,9 @@ Public Class DrukTest
 
     ''' <summary>Waits for the PDFs that cups-pdf writes after the files already there.</summary>
     Private Function Nowe(stare As String(), ile As Integer) As String()
-        Dim koniec As Date = Now.AddSeconds(60)
-        Do
-            Czekaj(500)
-            Dim pliki = IO.Directory.GetFiles(folderPdf, "*.pdf").Except(stare).OrderBy(Function(f) IO.File.GetLastWriteTime(f)).ToArray()
-            If pliki.Length >= ile OrElse Now > koniec Then Return pliki
-        Loop
+        Dim pliki = Function() IO.Directory.GetFiles(folderPdf, "*.pdf").Except(stare).OrderBy(Function(f) IO.File.GetLastWriteTime(f)).ToArray()
+        Czekaj_na(Function() pliki().Length >= ile, 60)
+        Return pliki()
     End Function
 
     <Fact>

@@ -1,16 +1,6 @@
 Public Class KoszykTest
     Inherits Pomoc
 
-    Private Function Wiersz(i As Integer) As String()
-        Return Okno.DataGridView1.Rows(i).Cells.Cast(Of DataGridViewCell).Take(7).Select(Function(k) CStr(k.Value)).ToArray()
-    End Function
-
-    Private Sub Dodaj(ParamArray wiersze()() As String)
-        For Each w In wiersze
-            Okno.DataGridView1.Rows.Add(w(0), w(1), w(2), w(3), w(4), w(5), w(6), False)
-        Next
-    End Sub
-
     <Fact>
     Public Sub Dodanie_do_koszyka_bierze_podglad_i_ilosc()
         Obrazy()
@@ -22,14 +12,14 @@ Public Class KoszykTest
         Okno.TextBox1.Text = ""
         Okno.Button23.PerformClick()
         Assert.Equal("Dodano 1 sztukę", Okno.Label6.Text)
-        Assert.Equal({"1", "Trampki_1001", "5", "37,00", "45,50", "1", "45,50"}, Wiersz(0))
+        Assert.Equal({"1", "Trampki_1001", "5", "37,00", "45,50", "1", "45,50"}, Siatka()(0))
         Okno.TextBox1.Text = "3"
         Okno.Button23.PerformClick()
         Assert.Equal("Dodano 3 sztuki", Okno.Label6.Text)
-        Assert.Equal({"2", "Trampki_1001", "5", "37,00", "45,50", "3", "136,50"}, Wiersz(1))
+        Assert.Equal({"2", "Trampki_1001", "5", "37,00", "45,50", "3", "136,50"}, Siatka()(1))
         Okno.TextBox1.Text = "0"
         Okno.Button23.PerformClick()
-        Assert.Equal({"Dodano 1 sztukę", "1"}, {Okno.Label6.Text, Wiersz(2)(5)})
+        Assert.Equal({"Dodano 1 sztukę", "1"}, {Okno.Label6.Text, Siatka()(2)(5)})
 
         Okno.Button3.PerformClick()
         Assert.True(Okno.Panel2.Visible)
@@ -41,8 +31,7 @@ Public Class KoszykTest
     <Fact>
     Public Sub Enter_otwiera_sztuki_a_koniec_edycji_liczy_sume_i_blokuje_komorke()
         Otworz()
-        Dodaj({"1", "Trampki_1001", "5", "37,00", "45,50", "1", "45,50"})
-        Okno.Button3.PerformClick()
+        Koszyk({"1", "Trampki_1001", "5", "37,00", "45,50", "1", "45,50"})
         Okno.DataGridView1.CurrentCell = Okno.DataGridView1.Rows(0).Cells(1)
 
         Okno.DataGridView1.Focus()
@@ -59,14 +48,13 @@ Public Class KoszykTest
     <Fact>
     Public Sub Ostatnia_kolumna_usuwa_wiersz_suma_liczy_a_czyszczenie_oproznia()
         Otworz()
-        Dodaj({"1", "Trampki_1001", "5", "37,00", "45,50", "1", "45,50"},
-              {"2", "Kozaki_1002", "0", "97,56", "120,00", "2", "240,00"},
-              {"3", "Kapcie_1003", "2", "8,12", "9,99", "1", "9,99"})
-        Okno.Button3.PerformClick()
+        Koszyk({"1", "Trampki_1001", "5", "37,00", "45,50", "1", "45,50"},
+               {"2", "Kozaki_1002", "0", "97,56", "120,00", "2", "240,00"},
+               {"3", "Kapcie_1003", "2", "8,12", "9,99", "1", "9,99"})
         Okno.DataGridView1.CurrentCell = Okno.DataGridView1.Rows(0).Cells(7)
         Zdarzenie(Okno.DataGridView1, "OnCellClick", New DataGridViewCellEventArgs(7, 0))
         Assert.Equal({"1", "2"}, Okno.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(w) CStr(w.Cells(0).Value)))
-        Assert.Equal("Kozaki_1002", Wiersz(0)(1))
+        Assert.Equal("Kozaki_1002", Siatka()(0)(1))
 
         Okno.Button8.PerformClick()
         Assert.Equal({"Suma: 249,99"}, Komunikaty)
@@ -84,12 +72,12 @@ Public Class KoszykTest
     Public Sub Zegar_zapisuje_koszyk_a_pusty_koszyk_usuwa_plik()
         Otworz()
         Assert.True(Okno.Timer1.Enabled)
-        Dodaj({"1", "Trampki_1001", "5", "37,00", "45,50", "2", "91,00"})
+        Koszyk(Trampki)
         Okno.TextBox2.Text = "Jan Kowalski"
         Zdarzenie(Okno.Timer1, "OnTick", EventArgs.Empty)
         Dim zapis As String() = IO.File.ReadAllLines(Sciezka("koszyk.txt"), Text.Encoding.Default)
         Assert.Equal("Jan Kowalski", zapis(1))
-        Assert.Equal("   1  " & "Trampki_1001".PadRight(37) & "5".PadLeft(10) & "37,00".PadLeft(10) & "45,50".PadLeft(10) & "2".PadLeft(10) & "91,00".PadLeft(10), zapis(4))
+        Assert.Equal(Linia(Trampki), zapis(4))
 
         Okno.DataGridView1.Rows.Clear()
         Zdarzenie(Okno.Timer1, "OnTick", EventArgs.Empty)

@@ -30,13 +30,6 @@ Public Class MailTest
         Return p
     End Function
 
-    Private Sub Czekaj_na(warunek As Func(Of Boolean))
-        Dim koniec As Date = Now.AddSeconds(30)
-        Do While Not warunek() And Now < koniec
-            Czekaj(100)
-        Loop
-    End Sub
-
     <Fact>
     Public Sub Wysylka_wymaga_wypelnionego_config_ini_i_wysyla_zaznaczone_zamowienie()
         IO.Directory.CreateDirectory(Sciezka("ZAMÓWIENIA"))

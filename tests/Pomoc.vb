@@ -82,6 +82,35 @@ Public MustInherit Class Pomoc
         Return wezel
     End Function
 
+    ''' <summary>Cart rows: No., Kod produktu, Na stanie, Cena_N, Cena_B, Sztuk, Suma.</summary>
+    Protected Shared ReadOnly Trampki As String() = {"1", "Trampki_1001", "5", "37,00", "45,50", "2", "91,00"}
+    Protected Shared ReadOnly Kozaki As String() = {"2", "Kozaki_1002", "0", "97,56", "120,00", "1", "120,00"}
+
+    ''' <summary>A cart row as koszyk.txt and the orders hold it, in fixed-width columns.</summary>
+    Protected Shared Function Linia(w As String()) As String
+        Return w(0).PadLeft(4) & "  " & w(1).PadRight(37) & String.Concat(w.Skip(2).Select(Function(k) k.PadLeft(10)))
+    End Function
+
+    ''' <summary>Shows the cart and puts these rows into it.</summary>
+    Protected Sub Koszyk(ParamArray wiersze()() As String)
+        Okno.Button3.PerformClick()
+        For Each w In wiersze
+            Okno.DataGridView1.Rows.Add(w(0), w(1), w(2), w(3), w(4), w(5), w(6), False)
+        Next
+    End Sub
+
+    Protected Function Siatka() As String()()
+        Return Okno.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(w) w.Cells.Cast(Of DataGridViewCell).Take(7).Select(Function(k) CStr(k.Value)).ToArray()).ToArray()
+    End Function
+
+    ''' <summary>Lets the form work until the condition holds, for the given seconds at most.</summary>
+    Protected Shared Sub Czekaj_na(warunek As Func(Of Boolean), Optional sekundy As Integer = 30)
+        Dim koniec As Date = Now.AddSeconds(sekundy)
+        Do While Not warunek() And Now < koniec
+            Czekaj(100)
+        Loop
+    End Sub
+
     Protected Function Otworz() As Form1
         Okno = New Form1()
         Okno.Show()

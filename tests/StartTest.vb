@@ -5,7 +5,7 @@ Public Class StartTest
         IO.Directory.CreateDirectory(Sciezka("Katalog"))
         IO.File.WriteAllLines(Sciezka("koszyk.txt"), {"Zamawiający:", "Jan Kowalski", "",
             "No.   Kod produktu                          Na stanie    Cena_N    Cena_B     Sztuk      Suma  ",
-            "   1  " & "Trampki_1001".PadRight(37) & "5".PadLeft(10) & "37,00".PadLeft(10) & "45,50".PadLeft(10) & "2".PadLeft(10) & "91,00".PadLeft(10),
+            Linia(Trampki),
             "", "91,00".PadLeft(83), "", "", "Uwagi: ", "pilne"}, Text.Encoding.Default)
     End Sub
 
@@ -19,8 +19,7 @@ Public Class StartTest
         Assert.Contains(Sciezka("Katalog"), korzen.Nodes.Cast(Of TreeNode).Select(Function(w) CStr(w.Tag)))
         Assert.Equal({"", "0 - 2", "2 - 5", "5 - 10", "10 - 20", "20 - 50", "50 - 100", "100 - "}, Okno.ComboBox1.Items.Cast(Of String))
         Assert.Equal(1, Okno.DataGridView1.RowCount)
-        Assert.Equal({"1", "Trampki_1001", "5", "37,00", "45,50", "2", "91,00"},
-                     Okno.DataGridView1.Rows(0).Cells.Cast(Of DataGridViewCell).Take(7).Select(Function(k) CStr(k.Value)))
+        Assert.Equal({Trampki}, Siatka())
         Assert.Equal("Jan Kowalski", Okno.TextBox2.Text)
         Assert.Equal("pilne", Okno.TextBox3.Text)
         Assert.Equal(Okno.Text, Okno.Label17.Text)

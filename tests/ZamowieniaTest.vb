@@ -13,25 +13,11 @@ Public Class ZamowieniaTest
         IO.File.Delete(otwarte)
     End Sub
 
-    Private Sub Koszyk(ParamArray wiersze()() As String)
-        Okno.Button3.PerformClick()
-        For Each w In wiersze
-            Okno.DataGridView1.Rows.Add(w(0), w(1), w(2), w(3), w(4), w(5), w(6), False)
-        Next
-    End Sub
-
-    Private Function Siatka() As String()()
-        Return Okno.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(w) w.Cells.Cast(Of DataGridViewCell).Take(7).Select(Function(k) CStr(k.Value)).ToArray()).ToArray()
-    End Function
-
-    Private Shared ReadOnly trampki As String() = {"1", "Trampki_1001", "5", "37,00", "45,50", "2", "91,00"}
-    Private Shared ReadOnly kozaki As String() = {"2", "Kozaki_1002", "0", "97,56", "120,00", "1", "120,00"}
-
     <Fact>
     Public Sub Zapis_zamowienia_tworzy_plik_czysci_koszyk_i_otwiera_plik()
         Otwieranie()
         Otworz()
-        Koszyk(trampki, kozaki)
+        Koszyk(Trampki, Kozaki)
         Okno.TextBox2.Text = "Jan Kowalski"
         Okno.TextBox3.Text = "pilne"
         Okno.Button5.PerformClick()
@@ -40,7 +26,7 @@ Public Class ZamowieniaTest
         Assert.Matches("^\d{8}_\d{6}_Jan Kowalski\.txt$", IO.Path.GetFileName(plik))
         Dim tekst As String() = IO.File.ReadAllLines(plik, Text.Encoding.Default)
         Assert.Equal({"Zamawiający:", "Jan Kowalski", ""}, tekst.Take(3))
-        Assert.Equal("   1  " & "Trampki_1001".PadRight(37) & "5".PadLeft(10) & "37,00".PadLeft(10) & "45,50".PadLeft(10) & "2".PadLeft(10) & "91,00".PadLeft(10), tekst(4))
+        Assert.Equal(Linia(Trampki), tekst(4))
         Assert.Equal("211,00".PadLeft(93), tekst(7))
         Assert.Equal({"Uwagi: ", "pilne"}, tekst.Skip(10))
         Assert.Equal(0, Okno.DataGridView1.RowCount)
@@ -54,7 +40,7 @@ Public Class ZamowieniaTest
         Otwieranie()
         Otworz()
         For Each kto In zamawiajacy
-            Koszyk(trampki, kozaki)
+            Koszyk(Trampki, Kozaki)
             Okno.TextBox2.Text = kto
             Okno.TextBox3.Text = "uwagi " & kto
             Okno.Button5.PerformClick()
@@ -73,7 +59,7 @@ Public Class ZamowieniaTest
 
         Okno.Button10.PerformClick()
         Assert.Empty(Komunikaty)
-        Assert.Equal({trampki, kozaki}, Siatka())
+        Assert.Equal({Trampki, Kozaki}, Siatka())
         Assert.Equal({"Jan", "uwagi Jan"}, {Okno.TextBox2.Text, Okno.TextBox3.Text})
         Assert.True(Okno.Panel2.Visible)
 
@@ -84,7 +70,7 @@ Public Class ZamowieniaTest
         Assert.Equal(1, Okno.DataGridView1.RowCount)
         Odpowiedz = DialogResult.OK
         Okno.Button10.PerformClick()
-        Assert.Equal({trampki, kozaki}, Siatka())
+        Assert.Equal({Trampki, Kozaki}, Siatka())
     End Sub
 
     <Fact>
