@@ -1,7 +1,7 @@
 Public Class StartTest
     Inherits Pomoc
 
-    Private Sub Koszyk()
+    Private Sub Zapisz_koszyk()
         IO.Directory.CreateDirectory(Sciezka("Katalog"))
         IO.File.WriteAllLines(Sciezka("koszyk.txt"), {"Zamawiający:", "Jan Kowalski", "",
             "No.   Kod produktu                          Na stanie    Cena_N    Cena_B     Sztuk      Suma  ",
@@ -11,7 +11,7 @@ Public Class StartTest
 
     <Fact>
     Public Sub Start_buduje_drzewo_ceny_i_przywraca_koszyk()
-        Koszyk()
+        Zapisz_koszyk()
         Otworz()
 
         Dim korzen As TreeNode = Okno.TreeView1.Nodes(0)
@@ -27,7 +27,7 @@ Public Class StartTest
 
     <Fact>
     Public Sub Przyciski_okna_przelaczaja_uklad_pokazuja_orientacje_minimalizuja_i_zamykaja_z_zapisem()
-        Koszyk()
+        Zapisz_koszyk()
         Otworz()
         Assert.Equal(FormWindowState.Maximized, Okno.WindowState)
 
