@@ -11,10 +11,11 @@ Public Class DrukTest
         Return tekst.TrimEnd(ChrW(12), ControlChars.Lf).Split(ChrW(12))
     End Function
 
-    ''' <summary>Waits for the PDFs that cups-pdf writes after the files already there.</summary>
+    ''' <summary>Waits for the PDFs that cups-pdf writes after the files already there, until each
+    ''' is written to its end.</summary>
     Private Function Nowe(stare As String(), ile As Integer) As String()
         Dim pliki = Function() IO.Directory.GetFiles(folderPdf, "*.pdf").Except(stare).OrderBy(Function(f) IO.File.GetLastWriteTime(f)).ToArray()
-        Czekaj_na(Function() pliki().Length >= ile, 60)
+        Czekaj_na(Function() pliki().Length >= ile AndAlso pliki().All(Function(f) IO.File.ReadAllText(f).TrimEnd().EndsWith("%%EOF")), 60)
         Return pliki()
     End Function
 
