@@ -169,7 +169,9 @@ Partial Public Class Form1
                 ratio = ratioY
             End If
             Dim newBmp As New Bitmap(CInt(InputImage.Width / ratio), CInt(InputImage.Height / ratio))
-            newBmp.SetResolution(InputImage.HorizontalResolution, InputImage.VerticalResolution)
+            ' Mono reads a .bmp, or a .jpg whose density has no unit, with a resolution of 0, and
+            ' SetResolution(0, 0) throws. Such a picture keeps newBmp's own resolution.
+            If InputImage.HorizontalResolution > 0 And InputImage.VerticalResolution > 0 Then newBmp.SetResolution(InputImage.HorizontalResolution, InputImage.VerticalResolution)
             Dim grOut As Graphics = Graphics.FromImage(newBmp)
             grOut.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
             grOut.DrawImage(InputImage, New Rectangle(0, 0, CInt(InputImage.Width / ratio), CInt(InputImage.Height / ratio)), 0, 0, InputImage.Width, InputImage.Height, GraphicsUnit.Pixel)
@@ -319,7 +321,8 @@ Partial Public Class Form1
             ratio = ratioY
         End If
         Dim newBmp As New Bitmap(CInt(InputImage.Width / ratio), CInt(InputImage.Height / ratio))
-        newBmp.SetResolution(InputImage.HorizontalResolution, InputImage.VerticalResolution)
+        ' A resolution of 0 (Mono, see ListBox2_SelectedIndexChanged) is not copied.
+        If InputImage.HorizontalResolution > 0 And InputImage.VerticalResolution > 0 Then newBmp.SetResolution(InputImage.HorizontalResolution, InputImage.VerticalResolution)
         Dim grOut As Graphics = Graphics.FromImage(newBmp)
         grOut.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
         grOut.DrawImage(InputImage, New Rectangle(0, 0, CInt(InputImage.Width / ratio), CInt(InputImage.Height / ratio)), 0, 0, InputImage.Width, InputImage.Height, GraphicsUnit.Pixel)

@@ -11,6 +11,8 @@ Public Class KatalogTest
 
     <Fact>
     Public Sub Przegladanie_pokazuje_foldery_obrazy_i_dane_z_magazynu()
+        Obraz(IO.Path.Combine("Katalog", "Sandaly"), "Sandaly_1004_20,00.bmp")
+        Obraz(IO.Path.Combine("Katalog", "Sandaly"), "Klapki_1005_15,00.jpg")
         Magazyn_butow()
         Otworz()
 
@@ -28,6 +30,16 @@ Public Class KatalogTest
         Okno.ListBox2.SelectedIndex = Okno.ListBox3.Items.IndexOf("Kozaki_1002_120,00.png")
         Assert.Equal({"Kozaki_1002", "0", "nie dostępny"}, {Okno.xScreenShotName.Text, Okno.Label12.Text, Okno.Label10.Text})
         Assert.Equal(Color.Red, Okno.Label10.ForeColor)
+
+        ' Under Mono, a .bmp or a .jpg saved by Bitmap.Save reads back with a resolution of 0.
+        Dim nazwy As String() = {"Sandaly_1004", "Klapki_1005"}
+        Wybierz("Katalog", "Sandaly")
+        Dim pierwszy As Integer = Array.IndexOf(nazwy, Okno.xScreenShotName.Text)
+        Okno.Button2.PerformClick()
+        Assert.Equal(nazwy(1 - pierwszy), Okno.xScreenShotName.Text)
+        Okno.Button1.PerformClick()
+        Assert.Equal(nazwy(pierwszy), Okno.xScreenShotName.Text)
+        Assert.NotNull(Okno.xScreenShotBox.Image)
     End Sub
 
     <Fact>

@@ -38,11 +38,13 @@ Public MustInherit Class Pomoc
         Return IO.Path.Combine({Folder}.Concat(czesci).ToArray())
     End Function
 
-    ''' <summary>Writes a picture named Name_Index_Price.ext into a folder beside the program.</summary>
+    ''' <summary>Writes a picture named Name_Index_Price.ext into a folder beside the program, as a
+    ''' .bmp, a .jpg (both without a resolution) or else a .png.</summary>
     Protected Sub Obraz(folder As String, nazwa As String, Optional szerokosc As Integer = 60)
         IO.Directory.CreateDirectory(Sciezka(folder))
         Using b As New Bitmap(szerokosc, 40)
-            b.Save(Sciezka(folder, nazwa), Imaging.ImageFormat.Png)
+            Dim format As Imaging.ImageFormat = If(nazwa.EndsWith(".bmp"), Imaging.ImageFormat.Bmp, If(nazwa.EndsWith(".jpg"), Imaging.ImageFormat.Jpeg, Imaging.ImageFormat.Png))
+            b.Save(Sciezka(folder, nazwa), format)
         End Using
     End Sub
 
