@@ -177,6 +177,7 @@ Partial Public Class Form1
             grOut.DrawImage(InputImage, New Rectangle(0, 0, CInt(InputImage.Width / ratio), CInt(InputImage.Height / ratio)), 0, 0, InputImage.Width, InputImage.Height, GraphicsUnit.Pixel)
             grOut.Dispose()
             InputImage.Dispose()
+            If xScreenShotBox.Image IsNot Nothing Then xScreenShotBox.Image.Dispose()
             xScreenShotBox.Image = newBmp
             xScreenShotName.Text = wytnij_nazwe(ListBox3.Items(ListBox2.SelectedIndex))
             ' sprawdz_dostepnosc runs after this and overwrites Label4 with the stock-list price,
@@ -244,9 +245,9 @@ Partial Public Class Form1
         reader = System.IO.File.OpenText(sciezka)
         trr = reader.ReadLine
         Do While Not trr Is Nothing
-            ' This is a prefix match on the line start, so code "12" also matches a line beginning
-            ' "123". The first matching line wins.
-            If Mid(trr, 1, Len(zwrot)) = zwrot Then
+            ' The line must start with the code followed by a blank, so code "12" doesn't match a
+            ' line beginning "123". The first matching line wins.
+            If Mid(trr, 1, Len(zwrot)) = zwrot And Trim(Mid(trr, Len(zwrot) + 1, 1)) = "" Then
                 ' The stock list uses fixed 1-based columns: availability 41-49, stock 65-73,
                 ' cena1 84-93, cena2 95-104. In the saved order, cena2 fills Cena_N and cena1
                 ' fills Cena_B.
@@ -282,8 +283,7 @@ Partial Public Class Form1
 
 
         If IsNumeric(ind) Then
-            ' An availability with a fraction, or one above 32767, throws here.
-            If Convert.ToInt16(ind) > 0 Then
+            If Convert.ToDouble(ind) > 0 Then
                 Label12.Text = ind.ToString
                 Return "dostępny"
             Else
@@ -301,12 +301,14 @@ Partial Public Class Form1
 
         If pForward Then
             ' Changing SelectedIndex raises SelectedIndexChanged, which redraws the picture and
-            ' fills the stock labels before the lines below run. Label4 then ends with the price
-            ' from the file name.
+            ' fills the stock labels before the lines below run. As there, the stock list's price
+            ' then replaces the one from the file name in Label4.
             If ListBox2.SelectedIndex < (ListBox2.Items.Count - 1) Then ListBox2.SelectedIndex += 1
         Else
             If (ListBox2.SelectedIndex > 0) Then ListBox2.SelectedIndex -= 1
         End If
+        ' An order is shown as text by the selection change; it is no picture.
+        If TreeView1.SelectedNode.Text.Contains("ZAMÓWIENIA") Then Exit Sub
 
         Dim picpath As String = (Label1.Text & IO.Path.DirectorySeparatorChar) & ListBox3.Items(ListBox2.SelectedIndex)
 
@@ -329,9 +331,11 @@ Partial Public Class Form1
         grOut.Dispose()
         InputImage.Dispose()
 
+        If xScreenShotBox.Image IsNot Nothing Then xScreenShotBox.Image.Dispose()
         xScreenShotBox.Image = newBmp
         xScreenShotName.Text = wytnij_nazwe(ListBox3.Items(ListBox2.SelectedIndex))
         Label4.Text = wytnij_cene(ListBox3.Items(ListBox2.SelectedIndex))
+        Label10.Text = sprawdz_dostepnosc(xScreenShotName.Text)
     End Sub
     Function wytnij_nazwe(ByVal nazwa As String)
         Dim zwrot As String = ""
@@ -424,8 +428,8 @@ Partial Public Class Form1
             Label6.Text = ""
             Exit Sub
         End If
-        ' An empty, "0" or non-numeric quantity becomes 1. Negative numbers are kept, and a
-        ' fraction or a value above 32767 throws at the Select.
+        ' An empty, "0" or non-numeric quantity becomes 1. Negative numbers, fractions and large
+        ' values are kept, as the cart's Sztuk column takes them.
         If Len(TextBox1.Text) = 0 Or TextBox1.Text = "0" Then
             TextBox1.Text = "1"
         Else
@@ -434,7 +438,7 @@ Partial Public Class Form1
                 TextBox1.Text = "1"
             End If
         End If
-        Select Case Convert.ToInt16(TextBox1.Text)
+        Select Case Convert.ToDouble(TextBox1.Text)
             Case 1
                 Label6.Text = "Dodano 1 sztukę"
             Case 2, 3, 4
@@ -479,9 +483,11 @@ Partial Public Class Form1
     End Sub
 
     Private Sub DataGridView1_CellClick(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
-        If e.ColumnIndex = 7 Then
-            ' Column 7 acts as the remove button. The remaining rows are renumbered from 1.
-            DataGridView1.Rows.Remove(DataGridView1.CurrentRow)
+        ' A click on the header has row index -1 and removes nothing.
+        If e.ColumnIndex = 7 And e.RowIndex >= 0 Then
+            ' Column 7 acts as the remove button for the clicked row. The remaining rows are
+            ' renumbered from 1.
+            DataGridView1.Rows.Remove(DataGridView1.Rows(e.RowIndex))
             Dim ccc As Int16 = 0
             For aaa = ccc To DataGridView1.RowCount - 1
                 DataGridView1.Rows(aaa).Cells(0).Value = (aaa + 1).ToString

@@ -43,7 +43,7 @@ Partial Public Class Form1
       ' This writes a template for the user to fill in and stops, because sending needs real
       ' values.
       Dim Stream1 As FileStream
-      Stream1 = New FileStream("config.ini", FileMode.Create, FileAccess.Write)
+      Stream1 = New FileStream(Application.StartupPath & IO.Path.DirectorySeparatorChar & "config.ini", FileMode.Create, FileAccess.Write)
       Dim Writer1 As StreamWriter
       Writer1 = New StreamWriter(Stream1, System.Text.Encoding.Default)
 
@@ -82,12 +82,12 @@ Partial Public Class Form1
       Exit Sub
     End If
 
-    If Me.ListBox2.Items.Count > 0 Then
+    If Me.ListBox2.Items.Count > 0 And ListBox2.SelectedIndex >= 0 Then
 
       Me.Label14.Visible = True
 
       ' ListBox3 holds the file names parallel to ListBox2, both indexed by
-      ' ListBox2.SelectedIndex, so an item must be selected here.
+      ' ListBox2.SelectedIndex, which the If above requires to be set.
       filename = Label1.Text & IO.Path.DirectorySeparatorChar & ListBox3.Items.Item(ListBox2.SelectedIndex)
 
       ' The button stays disabled until RunWorkerCompleted, so RunWorkerAsync is never called
@@ -104,17 +104,22 @@ Partial Public Class Form1
   ''' caught here, so RunWorkerCompleted always runs and re-enables the button.
   ''' </summary>
   Private Sub BackgroundWorker1_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
+    ' Declared before the Try, so the Finally releases the attached file whether or not the send
+    ' succeeds.
+    Dim SmtpServer As New SmtpClient
+
+    Dim mail As New MailMessage
     Try
 
-      Dim SmtpServer As New SmtpClient
-
-      Dim mail As New MailMessage
       SmtpServer.Credentials = New Net.NetworkCredential(email_from, pass)
 
       ' The port text is converted implicitly; a non-numeric value throws and is reported by the
       ' catch.
       SmtpServer.Port = port
       SmtpServer.Host = smtp
+      ' The login and the message go over STARTTLS, except to a server on this machine, where they
+      ' never leave it.
+      SmtpServer.EnableSsl = Not Net.Dns.GetHostAddresses(smtp).All(Function(adres) Net.IPAddress.IsLoopback(adres))
 
       mail = New MailMessage()
 
@@ -137,6 +142,9 @@ Partial Public Class Form1
     Catch ex As Exception
       MsgBox(ex.ToString)
 
+    Finally
+      mail.Dispose()
+      SmtpServer.Dispose()
     End Try
   End Sub
 
@@ -149,7 +157,7 @@ Partial Public Class Form1
   Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
     Dim index As Short
 
-    If ListBox2.Items.Count > 0 Then
+    If ListBox2.Items.Count > 0 And ListBox2.SelectedIndex >= 0 Then
 
       If MessageBox.Show("Czy chcesz skasować " + ListBox3.Items(ListBox2.SelectedIndex) + " ?", "Potwierdź usunięcie", MessageBoxButtons.OKCancel, MessageBoxIcon.None, MessageBoxDefaultButton.Button1) = DialogResult.OK Then
 
@@ -182,7 +190,7 @@ Partial Public Class Form1
 
   Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
 
-    If Me.ListBox2.Items.Count = 0 Then
+    If Me.ListBox2.Items.Count = 0 Or ListBox2.SelectedIndex < 0 Then
       Exit Sub
     End If
 
@@ -547,9 +555,9 @@ Partial Public Class Form1
     Try
 
 
-      ' The old basket is deleted first, so an empty grid leaves no koszyk.txt and the next start
-      ' restores nothing.
-      If File.Exists(Application.StartupPath & IO.Path.DirectorySeparatorChar & "koszyk.txt") Then
+      ' An empty grid deletes the old basket, so it leaves no koszyk.txt and the next start
+      ' restores nothing. Otherwise the old basket is replaced only once the new one is whole.
+      If File.Exists(Application.StartupPath & IO.Path.DirectorySeparatorChar & "koszyk.txt") And DataGridView1.RowCount = 0 Then
         File.Delete(Application.StartupPath & IO.Path.DirectorySeparatorChar & "koszyk.txt")
       End If
 
@@ -561,46 +569,48 @@ Partial Public Class Form1
 
 
         Dim file_zapis As String
-        file_zapis = Convert.ToString(Application.StartupPath & IO.Path.DirectorySeparatorChar & "koszyk.txt")
-        Dim fstr As New FileStream(file_zapis, FileMode.Create, FileAccess.Write)
+        file_zapis = Convert.ToString(Application.StartupPath & IO.Path.DirectorySeparatorChar & "koszyk.tmp")
+        Using fstr As New FileStream(file_zapis, FileMode.Create, FileAccess.Write)
 
 
-        Dim sw As New StreamWriter(fstr, System.Text.Encoding.Default)
-        Dim suma As Double = 0
+          Using sw As New StreamWriter(fstr, System.Text.Encoding.Default)
+            Dim suma As Double = 0
 
-        sw.Write("Zamawiający:" & vbCrLf)
-        sw.Write(TextBox2.Text)
-        sw.Write(vbCrLf & vbCrLf)
-        sw.Write("No.   Kod produktu                          Na stanie    Cena_N    Cena_B     Sztuk      Suma  " & vbCrLf)
+            sw.Write("Zamawiający:" & vbCrLf)
+            sw.Write(TextBox2.Text)
+            sw.Write(vbCrLf & vbCrLf)
+            sw.Write("No.   Kod produktu                          Na stanie    Cena_N    Cena_B     Sztuk      Suma  " & vbCrLf)
 
-        For i As Integer = 1 To DataGridView1.RowCount
-          Dim Kod As String = Convert.ToString(DataGridView1.Rows(i - 1).Cells(0).Value)
-          Dim Nazwa As String = Mid(Convert.ToString(DataGridView1.Rows(i - 1).Cells(1).Value), 1, 37)
-          Dim Na_stanie As String = Convert.ToString(DataGridView1.Rows(i - 1).Cells(2).Value)
-          Dim Cena_b As String = Convert.ToString(DataGridView1.Rows(i - 1).Cells(3).Value)
-          Dim Cena_n As String = Convert.ToString(DataGridView1.Rows(i - 1).Cells(4).Value)
-          Dim Sztuk As String = Convert.ToString(DataGridView1.Rows(i - 1).Cells(5).Value)
-          Dim Suma_ As String = Convert.ToString(DataGridView1.Rows(i - 1).Cells(6).Value)
-          suma += Convert.ToDouble(Suma_)
+            For i As Integer = 1 To DataGridView1.RowCount
+              Dim Kod As String = Convert.ToString(DataGridView1.Rows(i - 1).Cells(0).Value)
+              Dim Nazwa As String = Mid(Convert.ToString(DataGridView1.Rows(i - 1).Cells(1).Value), 1, 37)
+              Dim Na_stanie As String = Convert.ToString(DataGridView1.Rows(i - 1).Cells(2).Value)
+              Dim Cena_b As String = Convert.ToString(DataGridView1.Rows(i - 1).Cells(3).Value)
+              Dim Cena_n As String = Convert.ToString(DataGridView1.Rows(i - 1).Cells(4).Value)
+              Dim Sztuk As String = Convert.ToString(DataGridView1.Rows(i - 1).Cells(5).Value)
+              Dim Suma_ As String = Convert.ToString(DataGridView1.Rows(i - 1).Cells(6).Value)
+              suma += Convert.ToDouble(Suma_)
 
-          ' Fields are padded to fixed widths so the loaders can cut them back by position. Kod is
-          ' right-aligned in 4 characters, followed by two spaces and Nazwa in 37. Six
-          ' right-aligned 10-character columns then start at 44, 54, 64, 74 and 84. A full line is
-          ' 103 characters, so on reload it takes the Len > 75 branch. Each value must fit its
-          ' width: a longer one gives Space a negative count, which throws and ends the save in
-          ' the empty catch.
-          sw.Write(Space(4 - Len(Kod)) & Kod & "  " & Nazwa & Space(37 - Len(Nazwa)) & Space(10 - Len(Na_stanie)) & Na_stanie & Space(10 - Len(Cena_b)) & Cena_b & Space(10 - Len(Cena_n)) & Cena_n & Space(10 - Len(Sztuk)) & Sztuk & Space(10 - Len(Suma_)) & Suma_ & vbCrLf)
+              ' Fields are padded to fixed widths so the loaders can cut them back by position. Kod is
+              ' right-aligned in 4 characters, followed by two spaces and Nazwa in 37. Six
+              ' right-aligned 10-character columns then start at 44, 54, 64, 74 and 84. A full line is
+              ' 103 characters, so on reload it takes the Len > 75 branch. Each value must fit its
+              ' width: a longer one gives Space a negative count, which throws and ends the save in
+              ' the empty catch, and koszyk.txt keeps the basket saved before.
+              sw.Write(Space(4 - Len(Kod)) & Kod & "  " & Nazwa & Space(37 - Len(Nazwa)) & Space(10 - Len(Na_stanie)) & Na_stanie & Space(10 - Len(Cena_b)) & Cena_b & Space(10 - Len(Cena_n)) & Cena_n & Space(10 - Len(Sztuk)) & Sztuk & Space(10 - Len(Suma_)) & Suma_ & vbCrLf)
 
-        Next
+            Next
 
-        ' The total is right-aligned to end at column 83, e.g. "37,50" gets 78 spaces. Its first
-        ' four characters are blank, so on reload Kod is empty and no row is made from it.
-        sw.Write(vbCrLf & Space(83 - Len(Format(suma, "0.00"))) & Format(suma, "0.00") & vbCrLf)
-        sw.Write(vbCrLf & vbCrLf & "Uwagi: " & vbCrLf)
-        sw.Write(TextBox3.Text)
+            ' The total is right-aligned to end at column 83, e.g. "37,50" gets 78 spaces. Its first
+            ' four characters are blank, so on reload Kod is empty and no row is made from it.
+            sw.Write(vbCrLf & Space(83 - Len(Format(suma, "0.00"))) & Format(suma, "0.00") & vbCrLf)
+            sw.Write(vbCrLf & vbCrLf & "Uwagi: " & vbCrLf)
+            sw.Write(TextBox3.Text)
 
-        sw.Close()
-        fstr.Close()
+          End Using
+        End Using
+        File.Copy(file_zapis, Application.StartupPath & IO.Path.DirectorySeparatorChar & "koszyk.txt", True)
+        File.Delete(file_zapis)
 
 
       End If

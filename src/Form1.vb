@@ -216,7 +216,7 @@ Partial Public Class Form1
 
                         Dim nazwa_podkatalog_1 As String = ""
 
-                        Dim gora_drzewa As String = ""
+                        Dim gora_drzewa As TreeNode = Node
 
 
                         Do While nazwa_podkatalog.Contains(IO.Path.DirectorySeparatorChar)
@@ -244,19 +244,18 @@ Partial Public Class Form1
 
                             Else
 
-                                ' Find searches the whole tree by key and the first match is used,
-                                ' so nodes are attached by folder name alone. Two folders with the
-                                ' same name in different places land under the first one found.
-                                TreeView1.Nodes.Find(gora_drzewa, True)(0).Nodes.Add(nazwa_podkatalog_1, nazwa_podkatalog_1)
+                                ' Each level is looked up under the node of the level above and
+                                ' added only when it is missing there.
+                                If Not gora_drzewa.Nodes.ContainsKey(nazwa_podkatalog_1) Then gora_drzewa.Nodes.Add(nazwa_podkatalog_1, nazwa_podkatalog_1)
                             End If
 
                             k = k + 1
-                            gora_drzewa = nazwa_podkatalog_1
+                            gora_drzewa = gora_drzewa.Nodes(nazwa_podkatalog_1)
 
                         Loop
 
 
-                        TreeView1.Nodes.Find(nazwa_podkatalog_1, True)(0).Nodes.Add(nazwa_podkatalog, nazwa_podkatalog)
+                        If Not gora_drzewa.Nodes.ContainsKey(nazwa_podkatalog) Then gora_drzewa.Nodes.Add(nazwa_podkatalog, nazwa_podkatalog)
 
                     Else
                         ' Nodes added here get no key, so ContainsKey and Find do not see them.
@@ -391,7 +390,7 @@ dalej:
 
                         Dim nazwa_podkatalog_1 As String = ""
 
-                        Dim gora_drzewa As String = ""
+                        Dim gora_drzewa As TreeNode = Node
 
 
                         Do While nazwa_podkatalog.Contains(IO.Path.DirectorySeparatorChar)
@@ -416,16 +415,16 @@ dalej:
 
                             Else
 
-                                TreeView1.Nodes.Find(gora_drzewa, True)(0).Nodes.Add(nazwa_podkatalog_1, nazwa_podkatalog_1)
+                                If Not gora_drzewa.Nodes.ContainsKey(nazwa_podkatalog_1) Then gora_drzewa.Nodes.Add(nazwa_podkatalog_1, nazwa_podkatalog_1)
                             End If
 
                             k = k + 1
-                            gora_drzewa = nazwa_podkatalog_1
+                            gora_drzewa = gora_drzewa.Nodes(nazwa_podkatalog_1)
 
                         Loop
 
 
-                        TreeView1.Nodes.Find(nazwa_podkatalog_1, True)(0).Nodes.Add(nazwa_podkatalog, nazwa_podkatalog)
+                        If Not gora_drzewa.Nodes.ContainsKey(nazwa_podkatalog) Then gora_drzewa.Nodes.Add(nazwa_podkatalog, nazwa_podkatalog)
 
                     Else
                         Node.Nodes.Add(nazwa_podkatalog)
@@ -605,7 +604,7 @@ dalej:
 
                     Dim nazwa_podkatalog_1 As String = ""
 
-                    Dim gora_drzewa As String = ""
+                    Dim gora_drzewa As TreeNode = Node
 
 
                     Do While nazwa_podkatalog.Contains(IO.Path.DirectorySeparatorChar)
@@ -630,16 +629,16 @@ dalej:
 
                         Else
 
-                            TreeView1.Nodes.Find(gora_drzewa, True)(0).Nodes.Add(nazwa_podkatalog_1, nazwa_podkatalog_1)
+                            If Not gora_drzewa.Nodes.ContainsKey(nazwa_podkatalog_1) Then gora_drzewa.Nodes.Add(nazwa_podkatalog_1, nazwa_podkatalog_1)
                         End If
 
                         k = k + 1
-                        gora_drzewa = nazwa_podkatalog_1
+                        gora_drzewa = gora_drzewa.Nodes(nazwa_podkatalog_1)
 
                     Loop
 
 
-                    TreeView1.Nodes.Find(nazwa_podkatalog_1, True)(0).Nodes.Add(nazwa_podkatalog, nazwa_podkatalog)
+                    If Not gora_drzewa.Nodes.ContainsKey(nazwa_podkatalog) Then gora_drzewa.Nodes.Add(nazwa_podkatalog, nazwa_podkatalog)
 
                 Else
                     Node.Nodes.Add(nazwa_podkatalog)
@@ -671,13 +670,14 @@ dalej:
     End Function
 
     Sub GetAllChildren(parentNode As TreeNode, nodes As List(Of String))
-        For Each node As TreeNode In parentNode.Nodes
+        ' A copy is walked, so removing a node skips none of its siblings.
+        For Each node As TreeNode In parentNode.Nodes.Cast(Of TreeNode).ToArray()
 
             Dim k As Boolean = False
             For i = 0 To 100
-                ' With the default backslash separator, FullPath has the same "Shop\A\B" form
-                ' stored in nazwy_folderow, since the root node text is the start folder name.
-                If nazwy_folderow(i) = node.FullPath Then
+                ' FullPath has the same "Shop\A\B" form stored in nazwy_folderow, since the root
+                ' node text is the start folder name. A folder on the way to a listed one stays too.
+                If nazwy_folderow(i) = node.FullPath Or InStr(nazwy_folderow(i), node.FullPath & IO.Path.DirectorySeparatorChar) = 1 Then
                     k = True
                     Exit For
                 End If
@@ -688,7 +688,7 @@ dalej:
             End If
 
 
-            GetAllChildren(node, nodes)
+            If k Then GetAllChildren(node, nodes)
         Next
     End Sub
 
@@ -710,13 +710,14 @@ dalej:
                     Else
 
 
-                        If nazwy_folderow(i) = d Then
+                        If nazwy_folderow(i) = Mid(d, Len(cofnij_folder(Application.StartupPath)) + 2) Then
                             dont_add = True
                             Exit For
                         End If
                     End If
                 Next
-                ' Only subfolders whose full path is listed in nazwy_folderow are added.
+                ' Only subfolders listed in nazwy_folderow, which holds paths from the start folder's
+                ' name on, are added.
                 If dont_add = True Then
 
                     Dim index = d.LastIndexOf(IO.Path.DirectorySeparatorChar)
