@@ -143,6 +143,8 @@ Partial Public Class Form1
       MsgBox(ex.ToString)
 
     Finally
+      ' Mono's MailMessage.Dispose leaves the attachments open, so they are disposed here.
+      mail.Attachments.Dispose()
       mail.Dispose()
       SmtpServer.Dispose()
     End Try

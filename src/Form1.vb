@@ -684,7 +684,7 @@ dalej:
             Next i
             If k Then
             Else
-                TreeView1.Nodes.Remove(node)
+                parentNode.Nodes.Remove(node)
             End If
 
 

@@ -27,7 +27,7 @@ Public Class KatalogTest
         Assert.Equal({"45,50", "37,00", "10", "5", "dostępny"}, {Okno.Label4.Text, Okno.Label19.Text, Okno.Label16.Text, Okno.Label12.Text, Okno.Label10.Text})
         Assert.Equal(Color.Black, Okno.Label10.ForeColor)
 
-        Okno.ListBox2.SelectedIndex = Okno.ListBox3.Items.IndexOf("Kozaki_1002_120,00.png")
+        Okno.ListBox2.SelectedIndex = Okno.ListBox3.Items.IndexOf("Kozaki_1002_125,00.png")
         Assert.Equal({"Kozaki_1002", "0", "nie dostępny"}, {Okno.xScreenShotName.Text, Okno.Label12.Text, Okno.Label10.Text})
         Assert.Equal(Color.Red, Okno.Label10.ForeColor)
 
@@ -48,16 +48,20 @@ Public Class KatalogTest
         Otworz()
         Wybierz("Katalog", "Buty")
         Dim pierwszy As String = Okno.xScreenShotName.Text
+        Dim ceny As New Dictionary(Of String, String) From {{"Trampki_1001", "45,50"}, {"Kozaki_1002", "120,00"}}
 
         Okno.Button2.PerformClick()
         Assert.Equal(1, Okno.ListBox2.SelectedIndex)
         Assert.NotEqual(pierwszy, Okno.xScreenShotName.Text)
+        Assert.Equal(ceny(Okno.xScreenShotName.Text), Okno.Label4.Text)
         Okno.Button2.PerformClick()
         Assert.Equal(1, Okno.ListBox2.SelectedIndex)
+        Assert.Equal(ceny(Okno.xScreenShotName.Text), Okno.Label4.Text)
 
         Okno.Button1.PerformClick()
         Assert.Equal(0, Okno.ListBox2.SelectedIndex)
         Assert.Equal(pierwszy, Okno.xScreenShotName.Text)
+        Assert.Equal(ceny(pierwszy), Okno.Label4.Text)
         Okno.Button1.PerformClick()
         Assert.Equal(0, Okno.ListBox2.SelectedIndex)
     End Sub
@@ -72,9 +76,28 @@ Public Class KatalogTest
         Wybierz("Katalog", "Buty")
         Assert.Equal({"Trampki_1001"}, Lista())
 
+        ' Two found folders under one Buty; expanding a found folder adds its found subfolders.
+        Obraz(IO.Path.Combine("Katalog", "Buty", "Letnie"), "Kapcie_1006_19,99.png")
+        Okno.TextBox4.Text = "Kapcie"
+        Okno.Button9.PerformClick()
+        Dim katalog As TreeNode = Okno.TreeView1.Nodes(0).Nodes(0)
+        Assert.Equal({"Buty"}, Wezly(katalog))
+        Assert.Equal({"Letnie", "Zimowe"}, Wezly(katalog.Nodes(0)).OrderBy(Function(n) n))
+        Dim wezel As New TreeNode()
+        Okno.LoadDir_seek(Sciezka("Katalog", "Buty"), wezel)
+        Assert.Equal({"Letnie", "Zimowe"}, Wezly(wezel).OrderBy(Function(n) n))
+
+        For Each nazwa In {"Sandaly", "Torby", "Worki"}
+            IO.Directory.CreateDirectory(Sciezka("Katalog", nazwa, "Skorzane"))
+        Next
         Okno.TextBox4.Text = ""
         Klawisz(Okno.TextBox4, Keys.Enter)
         Assert.Contains(Sciezka("Katalog"), Okno.TreeView1.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(w) CStr(w.Tag)))
+
+        ' GetChildren keeps only the folders found by the last search and those on the way to them.
+        Wybierz("Katalog", "Buty")
+        Okno.GetChildren(Okno.TreeView1.Nodes(0))
+        Assert.Equal({"Buty"}, Wezly(Okno.TreeView1.Nodes(0).Nodes(0)))
     End Sub
 
     <Fact>
@@ -91,6 +114,7 @@ Public Class KatalogTest
         Assert.Equal({"Katalog"}, Wezly(Okno.TreeView1.Nodes(0)))
         Wybierz("Katalog", "Buty", "Zimowe")
         Assert.Equal({"Kapcie_1003"}, Lista())
+        Assert.Equal("40000", Okno.Label12.Text)
     End Sub
 
     <Fact>

@@ -20,6 +20,9 @@ Public Class KoszykTest
         Okno.TextBox1.Text = "0"
         Okno.Button23.PerformClick()
         Assert.Equal({"Dodano 1 sztukę", "1"}, {Okno.Label6.Text, Siatka()(2)(5)})
+        Okno.TextBox1.Text = "2,5"
+        Okno.Button23.PerformClick()
+        Assert.Equal({"Dodano 2,5 sztuk", "113,75"}, {Okno.Label6.Text, Siatka()(3)(6)})
 
         Okno.Button3.PerformClick()
         Assert.True(Okno.Panel2.Visible)
@@ -78,6 +81,11 @@ Public Class KoszykTest
         Dim zapis As String() = IO.File.ReadAllLines(Sciezka("koszyk.txt"), Text.Encoding.Default)
         Assert.Equal("Jan Kowalski", zapis(1))
         Assert.Equal(Linia(Trampki), zapis(4))
+
+        ' A quantity wider than its column can't be written; the basket saved before stays.
+        Okno.DataGridView1.Rows.Add("2", "Kozaki_1002", "0", "97,56", "120,00", "12345678901", "0,00", False)
+        Zdarzenie(Okno.Timer1, "OnTick", EventArgs.Empty)
+        Assert.Equal(zapis, IO.File.ReadAllLines(Sciezka("koszyk.txt"), Text.Encoding.Default))
 
         Okno.DataGridView1.Rows.Clear()
         Zdarzenie(Okno.Timer1, "OnTick", EventArgs.Empty)

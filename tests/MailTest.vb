@@ -46,6 +46,10 @@ Public Class MailTest
         Dim wydruk As New Text.StringBuilder()
         Using poczta As Process = Serwer(wydruk)
             Try
+                Okno.ListBox2.SelectedIndex = -1
+                Okno.Button11.PerformClick()
+                Assert.False(Okno.Label14.Visible)
+                Okno.ListBox2.SelectedIndex = 0
                 Okno.Button11.PerformClick()
                 Assert.True(Okno.Label14.Visible)
                 Czekaj_na(Function() Okno.Button11.Enabled)
@@ -55,6 +59,9 @@ Public Class MailTest
             Finally
                 poczta.Kill()
             End Try
+        End Using
+        ' The attachment is released once sent.
+        Using New IO.FileStream(Sciezka("ZAMÓWIENIA", Zamowienie), IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None)
         End Using
         Dim mail As String = wydruk.ToString()
         Assert.Contains("To: klient@localhost", mail)

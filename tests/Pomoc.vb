@@ -58,18 +58,20 @@ Public MustInherit Class Pomoc
         IO.File.WriteAllLines(Sciezka("magazyn.txt"), wiersze, Text.Encoding.Default)
     End Sub
 
-    ''' <summary>Pictures in Katalog/Buty and Katalog/Buty/Zimowe, and a file that is no picture.</summary>
+    ''' <summary>Pictures in Katalog/Buty and Katalog/Buty/Zimowe, and a file that is no picture. Kozaki's
+    ''' name holds another price than the stock list.</summary>
     Protected Sub Obrazy()
         Obraz(IO.Path.Combine("Katalog", "Buty"), "Trampki_1001_45,50.png")
-        Obraz(IO.Path.Combine("Katalog", "Buty"), "Kozaki_1002_120,00.png", 30)
+        Obraz(IO.Path.Combine("Katalog", "Buty"), "Kozaki_1002_125,00.png", 30)
         IO.File.WriteAllText(Sciezka("Katalog", "Buty", "opis.txt"), "")
         Obraz(IO.Path.Combine("Katalog", "Buty", "Zimowe"), "Kapcie_1003_9,99.png")
     End Sub
 
     Protected Sub Magazyn_butow()
-        Magazyn(Pozycja("1001", "5", "10", "Trampki", "45.50", "37.00"),
+        Magazyn(Pozycja("10010", "7", "70", "Trampek", "99.00", "88.00"),
+                Pozycja("1001", "5", "10", "Trampki", "45.50", "37.00"),
                 Pozycja("1002", "0", "3", "Kozaki", "120.00", "97.56"),
-                Pozycja("1003", "2", "1", "Kapcie", "9.99", "8.12"))
+                Pozycja("1003", "40000", "1", "Kapcie", "9.99", "8.12"))
     End Sub
 
     ''' <summary>Selects the node reached by these texts from the root, expanding on the way.</summary>

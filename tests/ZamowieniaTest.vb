@@ -56,6 +56,8 @@ Public Class ZamowieniaTest
         Assert.True(Okno.Panel3.Visible)
         Dim plik As String = Sciezka("ZAMÓWIENIA", CStr(Okno.ListBox3.Items(0)))
         Assert.Equal(IO.File.ReadAllText(plik, Text.Encoding.Default).Replace(vbCrLf, vbLf), Okno.RichTextBox1.Text.Replace(vbCrLf, vbLf))
+        Okno.Button2.PerformClick()
+        Assert.True(Okno.Panel3.Visible)
 
         Okno.Button10.PerformClick()
         Assert.Empty(Komunikaty)
@@ -77,6 +79,10 @@ Public Class ZamowieniaTest
     Public Sub Usuwanie_pyta_kasuje_plik_i_trzyma_listy_razem()
         Zamowienia("A", "B", "C")
         Dim pliki As String() = Okno.ListBox3.Items.Cast(Of String).ToArray()
+        Okno.ListBox2.SelectedIndex = -1
+        Okno.Button12.PerformClick()
+        Okno.Button10.PerformClick()
+        Assert.Equal({3, 0}, {IO.Directory.GetFiles(Sciezka("ZAMÓWIENIA")).Length, Okno.DataGridView1.RowCount})
         Okno.ListBox2.SelectedIndex = 2
 
         Odpowiedz = DialogResult.Cancel
