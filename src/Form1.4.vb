@@ -160,7 +160,7 @@ Partial Public Class Form1
         TreeView1.Size = New Size(TreeView1.Size.Width / przelicznik_w_poziomie, TreeView1.Size.Height / przelicznik_w_pionie)
 
         ListBox2.Location = New Point(ListBox2.Location.X / przelicznik_w_poziomie, ListBox2.Location.Y)
-        ListBox2.Size = New Size(ListBox2.Size.Width / przelicznik_w_poziomie, (ListBox2.Size.Height - 4) / przelicznik_w_pionie)
+        ListBox2.Size = New Size(ListBox2.Size.Width / przelicznik_w_poziomie, ListBox2.Size.Height / przelicznik_w_pionie)
 
         Label3.Location = New Point(Label3.Location.X / przelicznik_w_poziomie, Label3.Location.Y)
         xScreenShotName.Location = New Point(xScreenShotName.Location.X / przelicznik_w_poziomie, xScreenShotName.Location.Y)
