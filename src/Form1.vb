@@ -144,7 +144,7 @@ Partial Public Class Form1
 
                     index = d.LastIndexOf(IO.Path.DirectorySeparatorChar)
 
-                    Node.Nodes.Add(d.Substring(index + 1, d.Length - index - 1).ToString.Trim).Tag = d
+                    Node.Nodes.Add(d.Substring(index + 1, d.Length - index - 1).Trim).Tag = d
 
                     Node.LastNode.ImageIndex = 0
                 End If
@@ -227,13 +227,9 @@ Partial Public Class Form1
 
 
                             If k = 1 Then
-                                Dim sss = Node.Nodes.ContainsKey(nazwa_podkatalog_1)
-
-
-                                ' ContainsKey gives a Boolean, ToString turns it into "True" or
-                                ' "False", and the If converts that back. An existing key means
-                                ' the top-level node is reused instead of added twice.
-                                If sss.ToString Then
+                                ' An existing key means the top-level node is reused instead
+                                ' of added twice.
+                                If Node.Nodes.ContainsKey(nazwa_podkatalog_1) Then
 
                                 Else
                                     Node.Nodes.Add(nazwa_podkatalog_1, nazwa_podkatalog_1)
@@ -401,10 +397,7 @@ dalej:
 
 
                             If k = 1 Then
-                                Dim sss = Node.Nodes.ContainsKey(nazwa_podkatalog_1)
-
-
-                                If sss.ToString Then
+                                If Node.Nodes.ContainsKey(nazwa_podkatalog_1) Then
 
                                 Else
                                     Node.Nodes.Add(nazwa_podkatalog_1, nazwa_podkatalog_1)
@@ -615,10 +608,7 @@ dalej:
 
 
                         If k = 1 Then
-                            Dim sss = Node.Nodes.ContainsKey(nazwa_podkatalog_1)
-
-
-                            If sss.ToString Then
+                            If Node.Nodes.ContainsKey(nazwa_podkatalog_1) Then
 
                             Else
                                 Node.Nodes.Add(nazwa_podkatalog_1, nazwa_podkatalog_1)
@@ -698,11 +688,7 @@ dalej:
         If Node.Nodes.Count = 0 Then
             For Each d As String In My.Computer.FileSystem.GetDirectories(DirPath)
 
-                Dim dir As IO.DirectoryInfo = New IO.DirectoryInfo(d)
-                Dim Files As IO.FileInfo() = dir.GetFiles
-
-
-                Dim dont_add As Boolean = False
+                Dim dodaj As Boolean = False
 
                 For i = 0 To 100
                     If nazwy_folderow(i) = "" Then
@@ -711,14 +697,14 @@ dalej:
 
 
                         If nazwy_folderow(i) = Mid(d, Len(cofnij_folder(Application.StartupPath)) + 2) Then
-                            dont_add = True
+                            dodaj = True
                             Exit For
                         End If
                     End If
                 Next
                 ' Only subfolders listed in nazwy_folderow, which holds paths from the start folder's
                 ' name on, are added.
-                If dont_add = True Then
+                If dodaj = True Then
 
                     Dim index = d.LastIndexOf(IO.Path.DirectorySeparatorChar)
                     Node.Nodes.Add(d.Substring(index + 1, d.Length - index - 1))
