@@ -221,21 +221,21 @@ Partial Public Class Form1
         Return (proces)
     End Function
     Function sprawdz_dostepnosc(ByVal nazwa As String)
-        Dim zwrot As String = ""
+        Dim kod As String = ""
         Dim ind As String = ""
         Dim stan As String = ""
         Dim cena1 As String = ""
         Dim cena2 As String = ""
-        Dim trr As String
+        Dim linia As String
         For i = Len(nazwa) To 1 Step -1
             If Mid(nazwa, i, 1) = "_" Then
-                zwrot = Mid(nazwa, i + 1, Len(nazwa) - i + 2)
+                kod = Mid(nazwa, i + 1, Len(nazwa) - i + 2)
                 Exit For
             End If
         Next
         ' With no "_" in the name, or no magazyn.txt, the function returns "" and leaves the stock
         ' and price labels as they were.
-        If Len(zwrot) = 0 Then Return ""
+        If Len(kod) = 0 Then Return ""
 
         Dim sciezka As String = Application.StartupPath + IO.Path.DirectorySeparatorChar + "magazyn.txt"
         If Not File.Exists(sciezka) Then
@@ -243,21 +243,21 @@ Partial Public Class Form1
         End If
         Dim reader As System.IO.StreamReader
         reader = System.IO.File.OpenText(sciezka)
-        trr = reader.ReadLine
-        Do While Not trr Is Nothing
+        linia = reader.ReadLine
+        Do While Not linia Is Nothing
             ' The line must start with the code followed by a blank, so code "12" doesn't match a
             ' line beginning "123". The first matching line wins.
-            If Mid(trr, 1, Len(zwrot)) = zwrot And Trim(Mid(trr, Len(zwrot) + 1, 1)) = "" Then
+            If Mid(linia, 1, Len(kod)) = kod And Trim(Mid(linia, Len(kod) + 1, 1)) = "" Then
                 ' The stock list uses fixed 1-based columns: availability 41-49, stock 65-73,
                 ' cena1 84-93, cena2 95-104. In the saved order, cena2 fills Cena_N and cena1
                 ' fills Cena_B.
-                ind = Trim(Mid(trr, 41, 9))
-                stan = Trim(Mid(trr, 65, 9))
-                cena1 = Trim(Mid(trr, 84, 10))
-                cena2 = Trim(Mid(trr, 95, 10))
+                ind = Trim(Mid(linia, 41, 9))
+                stan = Trim(Mid(linia, 65, 9))
+                cena1 = Trim(Mid(linia, 84, 10))
+                cena2 = Trim(Mid(linia, 95, 10))
                 Exit Do
             End If
-            trr = reader.ReadLine
+            linia = reader.ReadLine
         Loop
         reader.Close()
 
@@ -268,7 +268,7 @@ Partial Public Class Form1
         End If
         cena1 = cena1.Replace(".", ",")
         cena2 = cena2.Replace(".", ",")
-        Label16.Text = stan.ToString
+        Label16.Text = stan
         If IsNumeric(cena1) Then
             Label4.Text = cena1
         Else
@@ -284,10 +284,10 @@ Partial Public Class Form1
 
         If IsNumeric(ind) Then
             If Convert.ToDouble(ind) > 0 Then
-                Label12.Text = ind.ToString
+                Label12.Text = ind
                 Return "dostępny"
             Else
-                Label12.Text = ind.ToString
+                Label12.Text = ind
                 Return "nie dostępny"
             End If
         Else
@@ -398,13 +398,13 @@ Partial Public Class Form1
         For i = Len(nazwa) To 1 Step -1
             If Mid(nazwa, i, 1) = "." Then
                 ' The extension check ignores case. A name without a dot fails.
-                Dim nnn As String = Mid(nazwa, i + 1, Len(nazwa))
-                nnn = nnn.ToLower
-                If nnn = "jpg" Or _
-                        nnn = "jpeg" Or _
-                        nnn = "bmp" Or _
-                        nnn = "png" Or _
-                        nnn = "gif" Then czy_dobry = True
+                Dim rozszerzenie As String = Mid(nazwa, i + 1, Len(nazwa))
+                rozszerzenie = rozszerzenie.ToLower
+                If rozszerzenie = "jpg" Or _
+                        rozszerzenie = "jpeg" Or _
+                        rozszerzenie = "bmp" Or _
+                        rozszerzenie = "png" Or _
+                        rozszerzenie = "gif" Then czy_dobry = True
                 Exit For
             End If
         Next
@@ -461,7 +461,7 @@ Partial Public Class Form1
         DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(5).Value = TextBox1.Text
         If IsNumeric(Label4.Text) And IsNumeric(TextBox1.Text) Then
             ' The line total is cena1 times the quantity. For 45,50 and 3 it is 136,50.
-            DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(6).Value = Convert.ToString(Format(Convert.ToDouble(Label4.Text) * Convert.ToDouble(TextBox1.Text), "0.00"))
+            DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(6).Value = Format(Convert.ToDouble(Label4.Text) * Convert.ToDouble(TextBox1.Text), "0.00")
         Else
             DataGridView1.Rows(DataGridView1.RowCount - 1).Cells(6).Value = "0,00"
         End If
@@ -488,9 +488,8 @@ Partial Public Class Form1
             ' Column 7 acts as the remove button for the clicked row. The remaining rows are
             ' renumbered from 1.
             DataGridView1.Rows.Remove(DataGridView1.Rows(e.RowIndex))
-            Dim ccc As Int16 = 0
-            For aaa = ccc To DataGridView1.RowCount - 1
-                DataGridView1.Rows(aaa).Cells(0).Value = (aaa + 1).ToString
+            For wiersz = 0 To DataGridView1.RowCount - 1
+                DataGridView1.Rows(wiersz).Cells(0).Value = (wiersz + 1).ToString
             Next
         End If
     End Sub
@@ -523,7 +522,7 @@ Partial Public Class Form1
             ' The name pattern is yyyyMMdd_HHmmss_ followed by up to 16 characters of the customer
             ' text. Two saves in the same second with the same customer overwrite each other
             ' because of FileMode.Create.
-            nazwa_pliku = Convert.ToString(Application.StartupPath & IO.Path.DirectorySeparatorChar & "ZAMÓWIENIA" & IO.Path.DirectorySeparatorChar + Format(Now(), "yyyyMMdd") + "_" + Format(Now(), "HHmmss") + "_" + nazwa_krotka + ".txt")
+            nazwa_pliku = Application.StartupPath & IO.Path.DirectorySeparatorChar & "ZAMÓWIENIA" & IO.Path.DirectorySeparatorChar + Format(Now(), "yyyyMMdd") + "_" + Format(Now(), "HHmmss") + "_" + nazwa_krotka + ".txt"
             fs1 = New System.IO.FileStream(nazwa_pliku, FileMode.Create, FileAccess.Write)
 
             sw = New System.IO.StreamWriter(fs1, System.Text.Encoding.Default)
