@@ -564,14 +564,12 @@ Partial Public Class Form1
       End If
 
       If DataGridView1.RowCount = 0 Then Exit Function
-      Dim nr As String = usun_zastrzezone_znaki(TextBox2.Text)
-      nr = Trim(Mid(nr, 1, 16))
 
       If DataGridView1.RowCount > 0 Then
 
 
         Dim file_zapis As String
-        file_zapis = Convert.ToString(Application.StartupPath & IO.Path.DirectorySeparatorChar & "koszyk.tmp")
+        file_zapis = Application.StartupPath & IO.Path.DirectorySeparatorChar & "koszyk.tmp"
         Using fstr As New FileStream(file_zapis, FileMode.Create, FileAccess.Write)
 
 
@@ -587,8 +585,8 @@ Partial Public Class Form1
               Dim Kod As String = Convert.ToString(DataGridView1.Rows(i - 1).Cells(0).Value)
               Dim Nazwa As String = Mid(Convert.ToString(DataGridView1.Rows(i - 1).Cells(1).Value), 1, 37)
               Dim Na_stanie As String = Convert.ToString(DataGridView1.Rows(i - 1).Cells(2).Value)
-              Dim Cena_b As String = Convert.ToString(DataGridView1.Rows(i - 1).Cells(3).Value)
-              Dim Cena_n As String = Convert.ToString(DataGridView1.Rows(i - 1).Cells(4).Value)
+              Dim Cena_n As String = Convert.ToString(DataGridView1.Rows(i - 1).Cells(3).Value)
+              Dim Cena_b As String = Convert.ToString(DataGridView1.Rows(i - 1).Cells(4).Value)
               Dim Sztuk As String = Convert.ToString(DataGridView1.Rows(i - 1).Cells(5).Value)
               Dim Suma_ As String = Convert.ToString(DataGridView1.Rows(i - 1).Cells(6).Value)
               suma += Convert.ToDouble(Suma_)
@@ -599,7 +597,7 @@ Partial Public Class Form1
               ' 103 characters, so on reload it takes the Len > 75 branch. Each value must fit its
               ' width: a longer one gives Space a negative count, which throws and ends the save in
               ' the empty catch, and koszyk.txt keeps the basket saved before.
-              sw.Write(Space(4 - Len(Kod)) & Kod & "  " & Nazwa & Space(37 - Len(Nazwa)) & Space(10 - Len(Na_stanie)) & Na_stanie & Space(10 - Len(Cena_b)) & Cena_b & Space(10 - Len(Cena_n)) & Cena_n & Space(10 - Len(Sztuk)) & Sztuk & Space(10 - Len(Suma_)) & Suma_ & vbCrLf)
+              sw.Write(Space(4 - Len(Kod)) & Kod & "  " & Nazwa & Space(37 - Len(Nazwa)) & Space(10 - Len(Na_stanie)) & Na_stanie & Space(10 - Len(Cena_n)) & Cena_n & Space(10 - Len(Cena_b)) & Cena_b & Space(10 - Len(Sztuk)) & Sztuk & Space(10 - Len(Suma_)) & Suma_ & vbCrLf)
 
             Next
 
@@ -638,8 +636,6 @@ Partial Public Class Form1
   End Sub
 
   Private Sub Form1_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
-    Dim kolumny As Short = 1
-
     If Me.WindowState = FormWindowState.Normal Then
 
       Exit Sub
