@@ -288,28 +288,25 @@ Partial Public Class Form1
 
         lpp = 0
 
-        Dim strPrinter As String
-
         ' A new document is made for each job, so the PrintPage handler is attached only to this
         ' job.
-        Dim NiePodmieniajNazwyDrukarki As New System.Drawing.Printing.PrintDocument
+        Dim dokument As New System.Drawing.Printing.PrintDocument
 
-        AddHandler NiePodmieniajNazwyDrukarki.PrintPage, AddressOf druk_raport_v2
-        strPrinter = ""
+        AddHandler dokument.PrintPage, AddressOf druk_raport_v2
         ' Tries each installed printer and stops at the one reporting itself as default. If none
         ' does, the last one tried stays selected. With no printers installed, the loop body never
         ' runs and the settings stay as created.
         For i As Integer = 0 To System.Drawing.Printing.PrinterSettings.InstalledPrinters.Count - 1
-            NiePodmieniajNazwyDrukarki.PrinterSettings.PrinterName = System.Drawing.Printing.PrinterSettings.InstalledPrinters.Item(i).ToString
-            If NiePodmieniajNazwyDrukarki.PrinterSettings.IsDefaultPrinter Then
-                NiePodmieniajNazwyDrukarki.PrinterSettings.PrinterName = System.Drawing.Printing.PrinterSettings.InstalledPrinters.Item(i).ToString
+            dokument.PrinterSettings.PrinterName = System.Drawing.Printing.PrinterSettings.InstalledPrinters.Item(i).ToString
+            If dokument.PrinterSettings.IsDefaultPrinter Then
+                dokument.PrinterSettings.PrinterName = System.Drawing.Printing.PrinterSettings.InstalledPrinters.Item(i).ToString
                 Exit For
             End If
         Next i
 
         ' A print failure is shown to the user instead of being propagated.
         Try
-            NiePodmieniajNazwyDrukarki.Print()
+            dokument.Print()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Błąd", _
             MessageBoxButtons.OK, MessageBoxIcon.Error)
