@@ -211,11 +211,11 @@ Partial Public Class Form1
     Dim file_to_open As String = (Label1.Text & IO.Path.DirectorySeparatorChar & ListBox3.Items(ListBox2.SelectedIndex))
 
     Dim FileReader As StreamReader
-    Dim overflow As Boolean = False
+    Dim po_naglowku As Boolean = False
     Dim uwagi As Boolean = False
     Dim tresc As String = ""
     Dim uwagi_ As String = ""
-    Dim uwagi_1 As String = ""
+    Dim zamawiajacy As String = ""
 
     Dim Kod__ As String
     Dim Nazwa_ As String
@@ -229,7 +229,7 @@ Partial Public Class Form1
     tresc = FileReader.ReadLine()
     While Not tresc Is Nothing
 
-      If overflow = True Then
+      If po_naglowku = True Then
 
         Kod__ = Trim(Mid(tresc, 1, 4))
 
@@ -280,14 +280,14 @@ Partial Public Class Form1
         ' Lines before the header go to the orderer box. The header, the Zamawiający: label and
         ' empty lines are dropped, so blank lines inside that text are lost on reload.
         If Mid(tresc, 1, 18) <> "No.   Kod produktu" And Mid(tresc, 1, 12) <> "Zamawiający:" And Len(tresc) > 0 Then
-          uwagi_1 &= (If(Len(uwagi_1) > 0, vbCrLf, "") & tresc)
+          zamawiajacy &= (If(Len(zamawiajacy) > 0, vbCrLf, "") & tresc)
         End If
       End If
 
       ' The header starts with this 18-character marker; only lines after it are parsed as
       ' products.
       If (Mid(tresc, 1, 18) = "No.   Kod produktu") Then
-        overflow = True
+        po_naglowku = True
       End If
 
       tresc = FileReader.ReadLine()
@@ -295,7 +295,7 @@ Partial Public Class Form1
 
     FileReader.Close()
 
-    TextBox2.Text = uwagi_1
+    TextBox2.Text = zamawiajacy
     TextBox3.Text = uwagi_
 
     Panel3.Visible = False
@@ -445,11 +445,11 @@ Partial Public Class Form1
       Dim file_to_open As String = Application.StartupPath & IO.Path.DirectorySeparatorChar & "koszyk.txt"
 
       Dim FileReader As StreamReader
-      Dim overflow As Boolean = False
+      Dim po_naglowku As Boolean = False
       Dim uwagi As Boolean = False
       Dim tresc As String = ""
       Dim uwagi_ As String = ""
-      Dim uwagi_1 As String = ""
+      Dim zamawiajacy As String = ""
 
       Dim Kod__ As String
       Dim Nazwa_ As String
@@ -463,7 +463,7 @@ Partial Public Class Form1
       tresc = FileReader.ReadLine()
       While Not tresc Is Nothing
 
-        If overflow = True Then
+        If po_naglowku = True Then
 
           Kod__ = Trim(Mid(tresc, 1, 4))
 
@@ -523,12 +523,12 @@ Partial Public Class Form1
 
         Else
           If Mid(tresc, 1, 18) <> "No.   Kod produktu" And Mid(tresc, 1, 12) <> "Zamawiający:" And Len(tresc) > 0 Then
-            uwagi_1 &= (If(Len(uwagi_1) > 0, vbCrLf, "") & tresc)
+            zamawiajacy &= (If(Len(zamawiajacy) > 0, vbCrLf, "") & tresc)
           End If
         End If
 
         If (Mid(tresc, 1, 18) = "No.   Kod produktu") Then
-          overflow = True
+          po_naglowku = True
         End If
 
         tresc = FileReader.ReadLine()
@@ -538,7 +538,7 @@ Partial Public Class Form1
       FileReader.Close()
 
 
-      TextBox2.Text = uwagi_1
+      TextBox2.Text = zamawiajacy
       TextBox3.Text = uwagi_
 
 
